@@ -1,0 +1,57 @@
+Public Class Conversion
+
+    Public Shared Function ToDate(ByVal Obj As Object) As Date
+        If Obj Is Nothing OrElse _
+          Obj.GetType Is GetType(DBNull) OrElse _
+          Obj.GetType Is GetType(String) And ToText(Obj) = "" Then
+            Return Nothing
+        End If
+
+        If IsDate(Obj) Then
+            Return CDate(Obj)
+        Else
+            Return Nothing
+        End If
+    End Function
+
+    Public Shared Function ToInteger(ByVal Obj As Object) As Integer
+        If Obj Is Nothing OrElse _
+           Obj.GetType Is GetType(DBNull) Then Return Nothing
+
+        If IsNumeric(Obj) Then
+            Return CInt(Obj)
+        Else
+            Return Nothing
+        End If
+    End Function
+
+    Public Shared Function ToDouble(ByVal Obj As Object) As Double
+        If Obj Is Nothing OrElse _
+           Obj.GetType Is GetType(DBNull) Then Return Nothing
+        If IsNumeric(Obj) Then
+            Return CDbl(Obj)
+        Else
+            Return Nothing
+        End If
+    End Function
+
+    Public Shared Function ToBoolean(ByVal Obj As Object) As Boolean
+        If Obj Is Nothing OrElse Obj.GetType Is GetType(DBNull) Then Return False
+        If Obj.GetType Is GetType(String) Then
+            If CStr(Obj) = "" Then
+                Return False
+            Else
+                Return CBool(Obj)
+            End If
+        Else
+            Return CBool(Obj)
+        End If
+    End Function
+
+    Public Shared Function ToText(ByVal Obj As Object) As String
+        If Obj Is Nothing OrElse _
+           Obj.GetType Is GetType(DBNull) Then Return ""
+        Return CStr(Obj)
+    End Function
+
+End Class

@@ -1,0 +1,12 @@
+Imports System.Xml.Serialization
+
+Namespace Objects
+<Serializable()> _
+Public Class Advertisement
+    Public ImageData() As Byte
+    Public HyperlinkURL As String = "http://www.vendor.example"
+
+End Class
+
+
+End Namespace

@@ -1,0 +1,67 @@
+Imports System.IO
+Imports System.Text.RegularExpressions
+
+Namespace Text
+Public Module Parse
+
+    Public Function GetCSSAttribute(ByVal AttributeName As String, ByVal CssStyle As String) As String
+        CssStyle = CssStyle.Replace(" ", "").Replace(vbCrLf, "").Replace(vbLf, "")
+
+        If CssStyle.IndexOf("{"c) <> -1 Or CssStyle.IndexOf("}"c) <> -1 Then
+            Throw New Exception("The style tag parameter appears to be a complete CSS style.  Please pass only the style details stored between the {...} tags of the style you wish to parse")
+        End If
+
+        Dim NewS As String = System.Text.RegularExpressions.Regex.Replace(CssStyle, "(?<pre>.*(;|\s|^))" & AttributeName & "[^:]*:(?<" & AttributeName & ">[^;]+)(;|$)(?<post>.*)", "${" & AttributeName & "}")
+
+        If NewS = CssStyle Then Return ""
+        Return NewS
+    End Function
+
+    Public Function GetHTMLAttribute(ByVal AttributeName As String, ByVal HTML As String) As String
+        AttributeName = AttributeName.ToLower()
+        HTML = HTML.ToLower()
+
+        If HTML.IndexOf(AttributeName + "=") = -1 Then Return "" 'the href attribute probably isn't included in this link.
+
+        Dim s As String = HTML.Substring(HTML.IndexOf(AttributeName + "=") + AttributeName.Length + 1) 'grab everything after the "HREF="
+        If s = "" Then Return "" 'something went wrong
+
+        Dim FirstCharacter As Char = s.Chars(0)
+        If FirstCharacter = """"c Or FirstCharacter = "'"c Then 'The html was formated like <a href="index.html">
+            s = s.Substring(1) 'Remove the " or ' at the beginning
+            s = s.Substring(0, s.IndexOf(FirstCharacter)) 'Everything now up to the next ' or " is the href
+        Else 'The html was probably formated like <a href=index.html>
+            'Cut off everything at the first whitespace or '>'
+            Dim firstwhitespace As Integer = s.Length
+            For Each terminator As String In New String() {" ", "/>", ">"}
+                Dim position As Integer = s.IndexOf(terminator)
+                If position <> -1 AndAlso position < firstwhitespace Then firstwhitespace = position
+            Next
+            s = s.Substring(0, firstwhitespace)
+        End If
+        Return s
+    End Function
+
+    Public Function GetFullUrl(ByVal URLWhereHrefFound As String, ByVal PossibilyRelativeHref As String) As String
+        URLWhereHrefFound = URLWhereHrefFound.ToLower()
+        PossibilyRelativeHref = PossibilyRelativeHref.ToLower()
+
+        If PossibilyRelativeHref.IndexOf("http://") <> -1 Then Return PossibilyRelativeHref 'already an absolute href
+
+        If PossibilyRelativeHref.StartsWith("/") Then PossibilyRelativeHref = PossibilyRelativeHref.Substring(1) 'remove / from the beginning...if there is one
+
+        Dim temp As String = URLWhereHrefFound.Replace("http://", "")
+        If temp.IndexOf("/") <> -1 Then
+            URLWhereHrefFound = "http://" + temp.Substring(0, temp.LastIndexOf("/")) 'get rid of the filename itself
+        End If
+        Do While PossibilyRelativeHref.StartsWith("../")
+            PossibilyRelativeHref = PossibilyRelativeHref.Substring(3)
+            URLWhereHrefFound = URLWhereHrefFound.Substring(0, URLWhereHrefFound.LastIndexOf("/"))
+        Loop
+        Return Path.Combine(URLWhereHrefFound, PossibilyRelativeHref).Replace("\", "/")
+
+    End Function
+
+
+End Module
+End Namespace

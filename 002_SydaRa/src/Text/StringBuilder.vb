@@ -1,0 +1,26 @@
+Namespace Text
+Public Class StringBuilder
+    Private S As System.Text.StringBuilder
+    Private Delimeter As String
+
+    Sub New(Optional ByVal Delimeter As String = "", Optional ByVal Capacity As Integer = 100)
+        S = New System.Text.StringBuilder(Capacity)
+        Me.Delimeter = Delimeter
+    End Sub
+
+    Public Sub Append(ByVal Text As String)
+        If Text = "" Then Return
+
+        If S.Length > 0 Then S.Append(Delimeter)
+        S.Append(Text)
+    End Sub
+
+    Public Function Length() As Integer
+        Return S.Length
+    End Function
+
+    Public Overrides Function ToString() As String
+        Return S.ToString
+    End Function
+End Class
+End Namespace
