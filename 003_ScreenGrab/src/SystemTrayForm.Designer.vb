@@ -1,5 +1,5 @@
 Partial Class SystemTrayForm
-    Inherits SydaRa.Forms.BaseForm
+    Inherits BaseForm
 
     'Form overrides dispose to clean up the component list.
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
