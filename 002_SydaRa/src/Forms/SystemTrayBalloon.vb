@@ -36,7 +36,7 @@ Public Class SystemTrayBalloon
         BalloonTitle = Title
         BalloonText = Text
         Me.Text = Title
-        Dim H As Integer = TextRenderer.MeasureText(Text, Font, New Size(252, 0), TextFormatFlags.WordBreak).Height + 44
+        Dim H As Integer = TextRenderer.MeasureText(Text, Font, New Size(248, 0), TextFormatFlags.WordBreak).Height + 44
         ClientSize = New Size(300, H)
         Dim Area As Rectangle = Screen.PrimaryScreen.WorkingArea
         Location = New Point(Area.Right - 308, Area.Bottom - H - 8)
@@ -51,7 +51,7 @@ Public Class SystemTrayBalloon
         Using Bold As New Font(Font, FontStyle.Bold)
             TextRenderer.DrawText(e.Graphics, BalloonTitle, Bold, New Point(44, 8), ForeColor)
         End Using
-        TextRenderer.DrawText(e.Graphics, BalloonText, Font, New Rectangle(44, 30, ClientSize.Width - 48, ClientSize.Height - 34), ForeColor, TextFormatFlags.WordBreak)
+        TextRenderer.DrawText(e.Graphics, BalloonText, Font, New Rectangle(44, 30, ClientSize.Width - 52, ClientSize.Height - 34), ForeColor, TextFormatFlags.WordBreak)
         e.Graphics.DrawRectangle(SystemPens.WindowFrame, 0, 0, ClientSize.Width - 1, ClientSize.Height - 1)
         MyBase.OnPaint(e)
     End Sub
