@@ -35,7 +35,7 @@ Module Program
             ElseIf Request.HttpMethod = "POST" AndAlso Request.Url.AbsolutePath = "/log" Then
                 Dim Body As String = New StreamReader(Request.InputStream, Encoding.UTF8).ReadToEnd()
                 Dim FileName As String = Path.Combine(LogFolder, "log-" & Now.ToString("yyyyMMdd-HHmmss-fff") & ".txt")
-                File.WriteAllText(FileName, Body, Encoding.UTF8)
+                File.WriteAllText(FileName, Body)
                 Answer = "stored " & Path.GetFileName(FileName)
                 Console.WriteLine(Now.ToString("s") & " log received (" & Body.Length & " characters), stored as " & FileName)
             Else
