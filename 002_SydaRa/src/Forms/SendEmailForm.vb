@@ -121,8 +121,9 @@ Public Class SendEmailForm
             For Each FileName As String In Attachments
                 Message.Attachments.Add(New Attachment(FileName))
             Next
-            Dim Client As New SmtpClient(Host, Port)
-            Client.Send(Message)
+            Using Client As New SmtpClient(Host, Port)
+                Client.Send(Message)
+            End Using
         End Using
     End Sub
 
