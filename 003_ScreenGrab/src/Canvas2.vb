@@ -1674,12 +1674,12 @@ Public Class Canvas2
 
         Try
             S = New SpecifyScreenshotTypeForm("Please specify how you would like your image to be formatted when sent via email")
-            S.SuggestedFileName = Main.Settings.GetSetting(ScreenGrabSettings.Keys.Email_PreviousFileName, "")
+            S(True) = Main.Settings.GetSetting(ScreenGrabSettings.Keys.Email_PreviousFileName, "")
             S.ShowDialog()
             ' An empty name cancels. The name is remembered as the next suggestion.
-            If S.NewFileName = "" Then Exit Sub
+            If S(False) = "" Then Exit Sub
 
-            FileName = S.NewFileName
+            FileName = S(False)
             Main.Settings.SetSetting(ScreenGrabSettings.Keys.Email_PreviousFileName, FileName)
         Catch ex As Exception
             MsgBox("Your file could not be named: " & ex.Message & ". Please try again")
@@ -1769,11 +1769,11 @@ Public Class Canvas2
 
         Try
             S = New SpecifyScreenshotTypeForm("Please specify how you would like your image to be formatted when sent via email")
-            S.SuggestedFileName = Main.Settings.GetSetting(ScreenGrabSettings.Keys.Email_PreviousFileName, "")
+            S(True) = Main.Settings.GetSetting(ScreenGrabSettings.Keys.Email_PreviousFileName, "")
             S.ShowDialog()
-            If S.NewFileName = "" Then Exit Sub
+            If S(False) = "" Then Exit Sub
 
-            FileName = S.NewFileName
+            FileName = S(False)
             Main.Settings.SetSetting(ScreenGrabSettings.Keys.Email_PreviousFileName, FileName)
         Catch ex As Exception
             MsgBox("Your file could not be named: " & ex.Message & ". Please try again")

@@ -20,10 +20,18 @@ Partial Public Class ImagePreviewControl
     Private CssStyle As String
     Private CssClass As String
 
-    Private StatusBrush As SolidBrush
+    Private StatusBrush As New SolidBrush(Color.Black)
     Public HTMLSize As Size
 
     Public Image As Bitmap
+
+    ''' <summary>
+    ''' RepositoryPath is the folder where the downloaded image is saved.
+    ''' </summary>
+    Public Sub New(ByVal RepositoryPath As String)
+        InitializeComponent()
+        Me.RepositoryPath = RepositoryPath
+    End Sub
 
     Public ReadOnly Property IsSelected() As Boolean
         Get
@@ -265,7 +273,7 @@ Partial Public Class ImagePreviewControl
         End Try
     End Sub
 
-    Private Sub ImagePreviewControl_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ImagePreviewControl_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.SizeChanged
         PnlProgress.Refresh()
     End Sub
 

@@ -224,7 +224,7 @@ Module Main
 
             MyLicense.Validate(strKey, 1)
 
-            If MyLicense.IsValid = True Then
+            If MyLicense.IsValid = False Then
                 If ShowPrompt = True Then
                     If Not MyLicense.ValidationMessage = "" Then MsgBox(MyLicense.ValidationMessage)
                 End If

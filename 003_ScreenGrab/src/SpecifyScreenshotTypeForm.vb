@@ -24,7 +24,7 @@ Partial Public Class SpecifyScreenshotTypeForm
         End Set
     End Property
 
-    Public Property SelectedFileName(Optional ByVal ShowFileName As Boolean = False) As String
+    Default Public Property SelectedFileName(ByVal ShowFileName As Boolean) As String
         Get
             Dim filename As String = Me.TxtFilename.Text.TrimEnd
             If filename = "" Then Return ""
@@ -104,14 +104,14 @@ Partial Public Class SpecifyScreenshotTypeForm
             MsgBox("Please enter a file name", MsgBoxStyle.OkOnly, "Input Required")
             Return
         End If
-        Dim filename As String = IO.Path.GetFileNameWithoutExtension(Me.TxtFilename.Text)
+        Dim filename As String = Path.GetFileNameWithoutExtension(Me.TxtFilename.Text)
         ' A name such as ".png" has an extension but no base name, so it is rejected here.
         If filename = "" Then
             MsgBox("Please enter a filename", MsgBoxStyle.OkOnly, "Input Required")
             Return
         End If
 
-        Dim extension As String = IO.Path.GetExtension(Me.TxtFilename.Text)
+        Dim extension As String = Path.GetExtension(Me.TxtFilename.Text)
         If extension = "" Then extension = SydaRa.Conversion.ToText(Me.DrpExtension.SelectedItem)
 
         extension = extension.ToLower.Replace(".", "")
