@@ -1,0 +1,92 @@
+Imports System.Reflection
+Imports System.Collections.Generic
+
+''' <summary>
+''' ScreenGrab's windows open with their resources, the naming dialog's rules, and the licence
+''' check's answer to a refused key.
+''' </summary>
+Public Class ScreenGrabFormsTests
+
+    ''' <summary>
+    ''' Runs Act while a timer closes each message box it shows (Mono's MessageBoxForm keeps its
+    ''' text in msgbox_text), and returns the texts shown.
+    ''' </summary>
+    Private Shared Function MessagesShownBy(ByVal Act As Action) As List(Of String)
+        Dim Shown As New List(Of String)
+        Dim T As New Timer
+        T.Interval = 200
+        AddHandler T.Tick, Sub(s, e)
+                               For Each F As Form In New ArrayList(Application.OpenForms)
+                                   Dim Text As FieldInfo = F.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                                   If Text IsNot Nothing Then
+                                       Shown.Add(CStr(Text.GetValue(F)))
+                                       F.Close()
+                                   End If
+                               Next
+                           End Sub
+        T.Start()
+        Try
+            Act()
+        Finally
+            T.Dispose()
+        End Try
+        Return Shown
+    End Function
+
+    <Fact>
+    Public Sub EachWindowOpensWithItsResources()
+        Dim Windows As Control() = {New ScreenGrab.Canvas2, New ScreenGrab.ColorPickerForm, New ScreenGrab.LoadScreenshotForm,
+            New ScreenGrab.ParseWebPageImagesForm(Nothing), New ScreenGrab.SettingsForm(New ScreenGrab.ScreenGrabSettings),
+            New ScreenGrab.SpecifyScreenshotTypeForm(""), New ScreenGrab.SplashScreen, New ScreenGrab.SystemTrayForm,
+            New ScreenGrab.ThumbnailForm, New ScreenGrab.ToolboxForm, New ScreenGrab.ViewPresentationsForm,
+            New ScreenGrab.WelcomeForm, New ScreenGrab.TextPrompt("text"), New ScreenGrab.CreatePresentationForm,
+            New ScreenGrab.ColorSummaryControl, New ScreenGrab.ImagePreviewControl(Path.GetTempPath),
+            New LicenseManager.EnterKeyForm(New SydaRa.RegistryEditor("ScreenshotEditorPro"), New ScreenGrabLicense.GraphicsKitLicenseValidator)}
+        For Each W As Control In Windows
+            Assert.Empty(MessagesShownBy(Sub()
+                                             W.Show()
+                                             Application.DoEvents()
+                                         End Sub))
+            W.Dispose()
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub NamingDialogAddsTheListedExtensionRefusesABadOneAndCancelsWhenEmpty()
+        Using D As New ScreenGrab.SpecifyScreenshotTypeForm("")
+            D(True) = "last.png"
+            D.Show()
+            Dim Name As TextBox = CType(D.Controls("TxtFilename"), TextBox)
+            ' "last" plus ".png", selected in the list from the suggested name.
+            Assert.Equal("last.png", D(False))
+
+            Name.Text = "shot.xyz"
+            Dim Shown As List(Of String) = MessagesShownBy(Sub() CType(D.Controls("BtnOk"), Button).PerformClick())
+            Assert.Contains("invalid image format", Shown(0))
+            Assert.True(D.Visible)
+            Assert.True(String.IsNullOrEmpty(D(False)))
+
+            Name.Text = ""
+            Assert.Equal("", D(False))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CheckLicenseWithARefusedKeyKeepsTheTrialAndSaysSo()
+        Dim Validator As New ScreenGrabLicense.GraphicsKitLicenseValidator
+        ' An expired key, which Validate refuses.
+        Dim Refused As String = Validator.Generate("", 1, New Date(2000, 1, 1))
+        Dim Reg As New SydaRa.RegistryEditor("ScreenshotEditorPro")
+        Dim Stored As String = Reg.GetKey(Validator.RegistryKey)
+        Dim MainModule As Type = GetType(ScreenGrab.ScreenGrabSettings).Assembly.GetType("ScreenGrab.Main")
+        Reg.SetKey(Validator.RegistryKey, Refused)
+        Try
+            Dim Shown As List(Of String) = MessagesShownBy(Sub() MainModule.GetMethod("CheckLicense").Invoke(Nothing, New Object() {True}))
+            Assert.Equal(New String() {"The license key was not recognised"}, Shown.ToArray)
+            Assert.False(CType(MainModule.GetField("MyLicense").GetValue(Nothing), LicenseManager.BaseLicenseValidator).IsValid)
+        Finally
+            Reg.SetKey(Validator.RegistryKey, Stored)
+        End Try
+    End Sub
+
+End Class
