@@ -47,7 +47,14 @@ Public Class ScreenGrabFormsTests
                                              W.Show()
                                              Application.DoEvents()
                                          End Sub))
-            W.Dispose()
+            ' Disposing the tray form ends the application, and Canvas2's Dispose fails under Mono
+            ' (it disposes menu items while enumerating them), so these two are only hidden.
+            If TypeOf W Is ScreenGrab.SystemTrayForm OrElse TypeOf W Is ScreenGrab.Canvas2 Then
+                W.Hide()
+                GC.SuppressFinalize(W)
+            Else
+                W.Dispose()
+            End If
         Next
     End Sub
 
