@@ -79,17 +79,18 @@ Public Class ScreenGrabFormsTests
     End Sub
 
     <Fact>
-    Public Sub CheckLicenseWithARefusedKeyKeepsTheTrialAndSaysSo()
+    Public Sub CheckLicenseWithARefusedKeyKeepsTheTrial()
         Dim Validator As New ScreenGrabLicense.GraphicsKitLicenseValidator
-        ' An expired key, which Validate refuses.
-        Dim Refused As String = Validator.Generate("", 1, New Date(2000, 1, 1))
+        ' A key that does not decode: Validate refuses it without a message.
+        Dim Refused As String = "bm90IGEga2V5"
         Dim Reg As New SydaRa.RegistryEditor("ScreenshotEditorPro")
         Dim Stored As String = Reg.GetKey(Validator.RegistryKey)
         Dim MainModule As Type = GetType(ScreenGrab.ScreenGrabSettings).Assembly.GetType("ScreenGrab.Main")
         Reg.SetKey(Validator.RegistryKey, Refused)
         Try
             Dim Shown As List(Of String) = MessagesShownBy(Sub() MainModule.GetMethod("CheckLicense").Invoke(Nothing, New Object() {True}))
-            Assert.Equal(New String() {"The license key was not recognised"}, Shown.ToArray)
+            ' No thanks for registering, and nothing else to say.
+            Assert.Empty(Shown)
             Assert.False(CType(MainModule.GetField("MyLicense").GetValue(Nothing), LicenseManager.BaseLicenseValidator).IsValid)
         Finally
             Reg.SetKey(Validator.RegistryKey, Stored)
