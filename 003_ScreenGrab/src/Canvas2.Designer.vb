@@ -8,13 +8,13 @@ Partial Class Canvas2
                 components.Dispose()
             End If
             Dim MI As MenuItem
-            For Each MI In Me.CMSelectedItem.MenuItems
+            For Each MI In New ArrayList(Me.CMSelectedItem.MenuItems)
                 If Not MI Is Nothing Then
                     MI.Dispose()
                     MI = Nothing
                 End If
             Next
-            For Each MI In Me.CMToolbox.MenuItems
+            For Each MI In New ArrayList(Me.CMToolbox.MenuItems)
                 If Not MI Is Nothing Then
                     MI.Dispose()
                     MI = Nothing
