@@ -17,7 +17,7 @@ Partial Public Class Trace
 
     ''' <summary>
     ''' Appends trace output to a log file. When the file grows past MaximumSize, LogFull is raised
-    ''' (once, until the log is cleared or trimmed); past MaximumSize + TrimSize the oldest part is
+    ''' (once, until the log is cleared); past MaximumSize + TrimSize the oldest part is
     ''' cut so the file never grows without bound.
     ''' </summary>
     Public Class FileTraceListener
