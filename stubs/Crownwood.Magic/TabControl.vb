@@ -1,0 +1,43 @@
+' Stand-in for the Magic library's TabControl, which no registry serves: a
+' System.Windows.Forms.TabControl with the members ScreenGrab's forms set.
+Namespace Controls
+Public Class TabControl
+    Inherits System.Windows.Forms.TabControl
+
+    Public Enum HideTabsModes
+        ShowAlways
+    End Enum
+
+    Public Enum VisualAppearance
+        MultiBox
+    End Enum
+
+    Private Pages As Collections.TabPageCollection
+
+    Public Sub New()
+        Pages = New Collections.TabPageCollection(Me)
+    End Sub
+
+    ''' <summary>The tabs are always shown.</summary>
+    Public Property HideTabsMode As HideTabsModes
+
+    ''' <summary>The tab strip's look: one box per tab, which is how these tabs draw.</summary>
+    Public Shadows Property Appearance As VisualAppearance
+
+    ''' <summary>True puts the tabs above the pages, False below.</summary>
+    Public Property PositionTop As Boolean
+        Get
+            Return Alignment = System.Windows.Forms.TabAlignment.Top
+        End Get
+        Set(ByVal Value As Boolean)
+            Alignment = If(Value, System.Windows.Forms.TabAlignment.Top, System.Windows.Forms.TabAlignment.Bottom)
+        End Set
+    End Property
+
+    Public Shadows ReadOnly Property TabPages As Collections.TabPageCollection
+        Get
+            Return Pages
+        End Get
+    End Property
+End Class
+End Namespace
