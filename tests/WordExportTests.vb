@@ -76,7 +76,7 @@ Public Class WordExportTests
 
         Dim Html As String = File.ReadAllText(Regex.Match(Output, "Word document: (.+)").Groups(1).Value.Trim())
         ' The paragraphs that are not empty, in document order.
-        Dim Paras As New List(Of Match)
+        Dim Paras As New System.Collections.Generic.List(Of Match)
         For Each M As Match In Regex.Matches(Html, "<p style=""([^""]*)"">(.*?)</p>")
             If M.Groups(2).Value <> "&nbsp;" Then Paras.Add(M)
         Next
