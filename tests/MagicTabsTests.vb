@@ -8,27 +8,15 @@ Public Class MagicTabsTests
     Public Sub AdvancedThumbnailTabIsRefusedWhenUnlicensed()
         ScreenGrab.Main.MyLicense = New ScreenGrabLicense.GraphicsKitLicenseValidator()
         Using F As New ScreenGrab.ThumbnailForm()
-            Dim Boxes As Integer = 0
-            Dim T As New Timer With {.Interval = 200}
-            AddHandler T.Tick, Sub()
-                                   Dim Fs(Application.OpenForms.Count - 1) As Form
-                                   CType(Application.OpenForms, ICollection).CopyTo(Fs, 0)
-                                   For Each D As Form In Fs
-                                       If D IsNot F Then Boxes += 1 : D.Close()
-                                   Next
-                               End Sub
-            T.Start()
-            F.Show()
-            Application.DoEvents()
-            Dim Tabs As Crownwood.Magic.Controls.TabControl = CType(F.Controls.Find("TabControl1", True)(0), Crownwood.Magic.Controls.TabControl)
-            Dim Advanced As Control = F.Controls.Find("TabAdvanced", True)(0)
+            Assert.Empty(WordExportTests.MessagesShownBy(Sub()
+                                                             F.Show()
+                                                             Application.DoEvents()
+                                                         End Sub))
+            Dim Advanced As Crownwood.Magic.Controls.TabPage = CType(F.Controls.Find("TabAdvanced", True)(0), Crownwood.Magic.Controls.TabPage)
             Assert.True(Advanced.Enabled)
-            Assert.Equal(0, Boxes)
-            Tabs.SelectedTab = CType(Advanced, Crownwood.Magic.Controls.TabPage)
-            Application.DoEvents()
-            T.Stop()
+            Dim Shown As System.Collections.Generic.List(Of String) = WordExportTests.MessagesShownBy(Sub() Advanced.Selected = True)
             Assert.False(Advanced.Enabled)
-            Assert.Equal(1, Boxes)
+            Assert.Contains("only available in the registered version", Assert.Single(Shown))
         End Using
     End Sub
 End Class

@@ -32,31 +32,37 @@ Public Class WordExportTests
         Return P
     End Function
 
-    ''' <summary>Runs Generate, closing (and counting) any message box it shows.</summary>
-    Private Shared Function Generate(ByVal Pres As ScreenGrab.Presentation, ByRef Output As String) As Integer
-        Dim Boxes As Integer = 0
+    ''' <summary>Runs Act while a timer closes each message box it shows; returns their texts.</summary>
+    Friend Shared Function MessagesShownBy(ByVal Act As Action) As System.Collections.Generic.List(Of String)
+        Dim Shown As New System.Collections.Generic.List(Of String)
         Dim T As New Timer With {.Interval = 200}
         AddHandler T.Tick, Sub()
-                               Dim Fs(Application.OpenForms.Count - 1) As Form
-                               CType(Application.OpenForms, ICollection).CopyTo(Fs, 0)
-                               For Each F As Form In Fs
-                                   Boxes += 1
-                                   F.Close()
+                               For Each F As Form In New ArrayList(Application.OpenForms)
+                                   Dim Text As Reflection.FieldInfo = F.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                   If Text IsNot Nothing Then Shown.Add(CStr(Text.GetValue(F))) : F.Close()
                                Next
                            End Sub
+        T.Start()
+        Try
+            Act()
+        Finally
+            T.Dispose()
+        End Try
+        Return Shown
+    End Function
+
+    ''' <summary>Runs Generate with the console captured into Output.</summary>
+    Private Shared Sub Generate(ByVal Pres As ScreenGrab.Presentation, ByRef Output As String)
         Dim Out As New StringWriter()
         Dim Was As TextWriter = Console.Out
         Console.SetOut(Out)
-        T.Start()
         Try
             Call New ScreenGrab.MicrosoftWordExport().Generate(Pres)
         Finally
-            T.Stop()
             Console.SetOut(Was)
             Output = Out.ToString()
         End Try
-        Return Boxes
-    End Function
+    End Sub
 
     <Fact>
     Public Sub GenerateWritesTheCentredTitleThenEachDescriptionAndPicture()
@@ -69,7 +75,8 @@ Public Class WordExportTests
         Dim Output As String = ""
         Dim Was As Boolean = SetWordInstalled(True)
         Try
-            Assert.Equal(0, Generate(Pres, Output))
+            Dim Shown As System.Collections.Generic.List(Of String) = MessagesShownBy(Sub() Generate(Pres, Output))
+            Assert.Empty(Shown)
         Finally
             SetWordInstalled(Was)
         End Try
