@@ -97,7 +97,7 @@ Public Class FileTraceListenerTests
 End Class
 
 Public Class DownloadThreadTests
-    Private Shared Function FreePort() As Integer
+    Friend Shared Function FreePort() As Integer
         Dim L As New TcpListener(IPAddress.Loopback, 0)
         L.Start()
         FreePort = CType(L.LocalEndpoint, IPEndPoint).Port

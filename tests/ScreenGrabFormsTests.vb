@@ -7,32 +7,6 @@ Imports System.Collections.Generic
 ''' </summary>
 Public Class ScreenGrabFormsTests
 
-    ''' <summary>
-    ''' Runs Act while a timer closes each message box it shows (Mono's MessageBoxForm keeps its
-    ''' text in msgbox_text), and returns the texts shown.
-    ''' </summary>
-    Private Shared Function MessagesShownBy(ByVal Act As Action) As List(Of String)
-        Dim Shown As New List(Of String)
-        Dim T As New Timer
-        T.Interval = 200
-        AddHandler T.Tick, Sub(s, e)
-                               For Each F As Form In New ArrayList(Application.OpenForms)
-                                   Dim Text As FieldInfo = F.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-                                   If Text IsNot Nothing Then
-                                       Shown.Add(CStr(Text.GetValue(F)))
-                                       F.Close()
-                                   End If
-                               Next
-                           End Sub
-        T.Start()
-        Try
-            Act()
-        Finally
-            T.Dispose()
-        End Try
-        Return Shown
-    End Function
-
     <Fact>
     Public Sub EachWindowOpensWithItsResources()
         Dim Windows As Control() = {New ScreenGrab.Canvas2, New ScreenGrab.ColorPickerForm, New ScreenGrab.LoadScreenshotForm,
@@ -43,7 +17,7 @@ Public Class ScreenGrabFormsTests
             New ScreenGrab.ColorSummaryControl, New ScreenGrab.ImagePreviewControl(Path.GetTempPath),
             New LicenseManager.EnterKeyForm(New SydaRa.RegistryEditor("ScreenshotEditorPro"), New ScreenGrabLicense.GraphicsKitLicenseValidator)}
         For Each W As Control In Windows
-            Assert.Empty(MessagesShownBy(Sub()
+            Assert.Empty(WordExportTests.MessagesShownBy(Sub()
                                              W.Show()
                                              Application.DoEvents()
                                          End Sub))
@@ -68,7 +42,7 @@ Public Class ScreenGrabFormsTests
             Assert.Equal("last.png", D(False))
 
             Name.Text = "shot.xyz"
-            Dim Shown As List(Of String) = MessagesShownBy(Sub() CType(D.Controls("BtnOk"), Button).PerformClick())
+            Dim Shown As List(Of String) = WordExportTests.MessagesShownBy(Sub() CType(D.Controls("BtnOk"), Button).PerformClick())
             Assert.Contains("invalid image format", Shown(0))
             Assert.True(D.Visible)
             Assert.True(String.IsNullOrEmpty(D(False)))
@@ -88,7 +62,7 @@ Public Class ScreenGrabFormsTests
         Dim MainModule As Type = GetType(ScreenGrab.ScreenGrabSettings).Assembly.GetType("ScreenGrab.Main")
         Reg.SetKey(Validator.RegistryKey, Refused)
         Try
-            Dim Shown As List(Of String) = MessagesShownBy(Sub() MainModule.GetMethod("CheckLicense").Invoke(Nothing, New Object() {True}))
+            Dim Shown As List(Of String) = WordExportTests.MessagesShownBy(Sub() MainModule.GetMethod("CheckLicense").Invoke(Nothing, New Object() {True}))
             ' No thanks for registering, and nothing else to say.
             Assert.Empty(Shown)
             Assert.False(CType(MainModule.GetField("MyLicense").GetValue(Nothing), LicenseManager.BaseLicenseValidator).IsValid)

@@ -8,13 +8,6 @@ Imports System.Text
 ''' </summary>
 Public Class ServerDialogsTests
 
-    Private Shared Function FreePort() As Integer
-        Dim L As New TcpListener(IPAddress.Loopback, 0)
-        L.Start()
-        FreePort = CType(L.LocalEndpoint, IPEndPoint).Port
-        L.Stop()
-    End Function
-
     Private Shared Function Find(ByVal F As Form, ByVal Name As String) As Control
         Return F.Controls.Find(Name, True)(0)
     End Function
@@ -82,7 +75,7 @@ Public Class ServerDialogsTests
 
     <Fact>
     Public Sub SendEmailSendsTheMessageWithItsAttachmentThenReportsTheSettings()
-        Dim Port As Integer = FreePort()
+        Dim Port As Integer = DownloadThreadTests.FreePort()
         Dim Received As New StringBuilder
         Dim Server As Thread = StartSmtp(Port, Received)
         Dim Attachment As String = Path.Combine(Path.GetTempPath(), "shot-" & Port & ".png")
@@ -110,7 +103,7 @@ Public Class ServerDialogsTests
     <Fact>
     Public Sub SendEmailRefusesAnEmptyOrBadAddressWithAMessage()
         ' Nothing listens on the port: a refused address must not even try to send.
-        Using F As New SydaRa.Forms.SendEmailForm("me@example.com", "", "127.0.0.1:" & FreePort(), "Screenshot", "", "", "")
+        Using F As New SydaRa.Forms.SendEmailForm("me@example.com", "", "127.0.0.1:" & DownloadThreadTests.FreePort(), "Screenshot", "", "", "")
             F.Show()
             For Each Address As String In New String() {"", "you at example", "you@example.com; nobody"}
                 Find(F, "CboTo").Text = Address
@@ -143,7 +136,7 @@ Public Class ServerDialogsTests
 
     <Fact>
     Public Sub CheckForUpdatesSaysCurrentOrWhereTheNewerVersionIs()
-        Dim Port As Integer = FreePort()
+        Dim Port As Integer = DownloadThreadTests.FreePort()
         Dim Seen As New ArrayList
         Dim Server As HttpListener = StartHttp(Port, "2.1.0" & vbCrLf & "http://127.0.0.1/get/2.1.0" & vbCrLf, Seen)
         Try
@@ -165,7 +158,7 @@ Public Class ServerDialogsTests
     <Fact>
     Public Sub CheckForUpdatesReportsAnUnreachableServerWithoutRaising()
         Dim Raised As Boolean
-        Dim Message As String = CheckUpdates("http://127.0.0.1:" & FreePort() & "/update", "1.0.0", Raised)
+        Dim Message As String = CheckUpdates("http://127.0.0.1:" & DownloadThreadTests.FreePort() & "/update", "1.0.0", Raised)
         Assert.Contains("could not be reached", Message)
         Assert.False(Raised)
     End Sub
@@ -173,7 +166,7 @@ Public Class ServerDialogsTests
     <Fact>
     Public Sub UploadTraceSendsTheLogAndClearsItOnlyOnceSent()
         Dim LogFile As String = Path.GetTempFileName()
-        Dim Port As Integer = FreePort()
+        Dim Port As Integer = DownloadThreadTests.FreePort()
         Dim Seen As New ArrayList
         Dim Listener As New SydaRa.IO.Trace.FileTraceListener(LogFile, 1000000, 30000)
         Listener.WriteLine("something went wrong")
