@@ -26,6 +26,8 @@ Public Class Canvas2
 
         ' KeyPreview lets the form see keys first, which PBCanvas_KeyDown relies on.
         Me.KeyPreview = True
+        ' InitialiseCanvas sizes the form to the screen, which font autoscaling on Show must not stretch.
+        Me.AutoScale = False
         Me.SetStyle(ControlStyles.DoubleBuffer, True)
     End Sub
 
