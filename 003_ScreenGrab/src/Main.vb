@@ -198,9 +198,10 @@ Module Main
 
         AddHandler Canvas.ViewPresentations, AddressOf ViewPresentations
 
-        Canvas.InitialiseCanvas(Img)
-
+        ' The canvas is shown before InitialiseCanvas shows its toolbox, so the window manager
+        ' stacks the owned toolbox above it.
         Canvas.Show()
+        Canvas.InitialiseCanvas(Img)
         Canvas.Focus()
         Canvas.Activate()
         Canvas.BringToFront()
