@@ -8,7 +8,6 @@ Imports System.Runtime.InteropServices
 Imports LicenseManager
 Imports SydaRa.Objects
 Imports SydaRa.IO
-Imports System.Windows.Forms
 
 ''' <summary>
 ''' Full-screen editing form. Pic holds the picture: Drawables(0) is the base screenshot and every
@@ -26,6 +25,8 @@ Public Class Canvas2
 
         ' KeyPreview lets the form see keys first, which PBCanvas_KeyDown relies on.
         Me.KeyPreview = True
+        ' InitialiseCanvas sizes the form to the screen, which font autoscaling on Show must not stretch.
+        Me.AutoScale = False
         Me.SetStyle(ControlStyles.DoubleBuffer, True)
     End Sub
 
