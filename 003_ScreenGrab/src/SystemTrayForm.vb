@@ -180,6 +180,7 @@ Public Class SystemTrayForm
     ''' on the form staying alive after a close request.
     ''' </summary>
     Private Sub SystemTrayForm_Closed(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+        SystemTrayIcon.Dispose()
         Me.Dispose()
     End Sub
 
