@@ -24,9 +24,10 @@ Public Class Highlight
         F.ClientSize = New Size(Size.Width + 16, Size.Height + 16)
         F.Location = Target.PointToScreen(New Point(0, Target.Height))
         Dim T As New Timer With {.Interval = 10000}
-        AddHandler T.Tick, Sub() F.Close()
-        AddHandler L.Click, Sub() F.Close()
-        AddHandler F.FormClosed, Sub() T.Dispose()
+        ' Disposed, not closed: Mono refuses Close while a modal form (the Thumbnail Generator) is active.
+        AddHandler T.Tick, Sub() F.Dispose()
+        AddHandler L.Click, Sub() F.Dispose()
+        AddHandler F.Disposed, Sub() T.Dispose()
         T.Start()
         If Modal Then
             F.ShowDialog(Owner)
