@@ -8,7 +8,6 @@ Imports System.Runtime.InteropServices
 Imports LicenseManager
 Imports SydaRa.Objects
 Imports SydaRa.IO
-Imports System.Windows.Forms
 
 ''' <summary>
 ''' Full-screen editing form. Pic holds the picture: Drawables(0) is the base screenshot and every
