@@ -1135,9 +1135,10 @@ Public Class Canvas2
             SFD.FileName = "Screenshot"
             SFD.Multiselect = False
             SFD.Title = "Save screenshot..."
-            ' The save runs inside FileOk while the dialog is still open.
+            ' The save runs inside FileOk while the dialog is still open. Mono ignores the Close
+            ' made there, under the modal dialog, so the canvas closes once the dialog is done.
             AddHandler SFD.FileOk, AddressOf OnFileSelected
-            SFD.ShowDialog(Me)
+            If SFD.ShowDialog(Me) = DialogResult.OK Then Me.Close()
         Catch ex As Exception
             Trace.WriteLine(ex.ToString)
             MsgBox("Your file could not be saved: " & ex.Message)
