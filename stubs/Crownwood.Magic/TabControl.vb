@@ -39,5 +39,19 @@ Public Class TabControl
             Return Pages
         End Get
     End Property
+
+    ''' <summary>
+    ''' Scales with each page's layout suspended: Mono both stretches a page's anchored controls as
+    ''' the page grows and then scales them, which puts right-anchored buttons off the page.
+    ''' </summary>
+    Protected Overrides Sub ScaleCore(ByVal dx As Single, ByVal dy As Single)
+        For Each Page As System.Windows.Forms.TabPage In MyBase.TabPages
+            Page.SuspendLayout()
+        Next
+        MyBase.ScaleCore(dx, dy)
+        For Each Page As System.Windows.Forms.TabPage In MyBase.TabPages
+            Page.ResumeLayout(False)
+        Next
+    End Sub
 End Class
 End Namespace
