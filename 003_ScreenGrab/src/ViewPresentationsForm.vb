@@ -124,9 +124,9 @@ Public Class ViewPresentationsForm
             Me.LblHeading1Font.Text = F.Name
 
             ' Runs last so the Finally in BindCurrentPresentation clears the HasChanged set by the
-            ' font labels' TextChanged above. A Nothing presentation also hides the edit tab and
-            ' disables Save.
-            Me.CurrentPresentation = Nothing
+            ' font labels' TextChanged above. It keeps the presentation SetSelectedPresentation
+            ' chose before showing; Nothing hides the edit tab and disables Save.
+            Me.CurrentPresentation = Me.CurrentPresentation
         Catch ex As Exception
             Trace.WriteLine(ex.ToString)
         End Try
