@@ -715,6 +715,7 @@ Public Class ViewPresentationsForm
             If F IsNot Nothing Then F.Dispose()
         End Try
         Me.LblBodyFont.Font = NF
+        Me.LblBodyFont.Text = NF.Name
     End Sub
 
     Private Sub LstPresentations_Paint(ByVal Obj As Object, ByVal E As System.Windows.Forms.PaintEventArgs) Handles LstPresentations.Paint
@@ -742,6 +743,7 @@ Public Class ViewPresentationsForm
             If F IsNot Nothing Then F.Dispose()
         End Try
         Me.LblHeading1Font.Font = NF
+        Me.LblHeading1Font.Text = NF.Name
     End Sub
 
 #End Region
