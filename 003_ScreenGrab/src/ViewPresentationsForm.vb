@@ -318,13 +318,15 @@ Public Class ViewPresentationsForm
             Catch
             End Try
 
-            Dim F As Canvas2 = Main.InitialiseCanvas(DrawableImg.Img)
+            ' Made here, not shown by Main.InitialiseCanvas and hidden again: Mono's ShowDialog
+            ' disables every open form, a hidden one too, which left the canvas deaf to the mouse.
+            Dim F As New Canvas2
+            AddHandler F.ViewPresentations, AddressOf Main.ViewPresentations
+            F.InitialiseCanvas(DrawableImg.Img)
             F.Pic = DrawablePic
             F.OriginalImage = DrawableImg.Img
             F.Width = DrawableImg.Img.Width
             F.Height = DrawableImg.Img.Height
-            F.Hide()
-            ' ShowDialog throws on a form that is already visible, so the canvas is hidden first.
             F.ShowDialog(Me)
             F.Dispose()
             ' Rebinds with no argument so the control re-reads the edited data.
