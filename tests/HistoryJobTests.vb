@@ -2,7 +2,8 @@ Imports System.Reflection
 
 ''' <summary>
 ''' The editor's history and Load Screenshot: closing the editor saves the picture as
-''' data/yyyyMMddHHmmss.bbs, and Load Screenshot lists those files newest first.
+''' data/yyyyMMddHHmmss.bbs, and Load Screenshot lists those files newest first. Also the
+''' Presentation Creator opened on a presentation, as "edit this presentation now" does.
 ''' </summary>
 Public Class HistoryJobTests
 
@@ -76,6 +77,25 @@ Public Class HistoryJobTests
         Finally
             File.Delete(Older)
             File.Delete(Newer)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PresentationCreatorOpensOnThePresentationChosenBeforeShowing()
+        Dim P As New ScreenGrab.Presentation With {.Title = "Chosen " & Guid.NewGuid().ToString("N"), .IsNew = True}
+        P.Save(False)
+        Try
+            Using F As New ScreenGrab.ViewPresentationsForm
+                F.BindPresentations()
+                F.SetSelectedPresentation(P.FileName)
+                Assert.Empty(WordExportTests.MessagesShownBy(Sub()
+                                                                 F.Show()
+                                                                 Application.DoEvents()
+                                                             End Sub))
+                Assert.Equal(P.Title, F.Controls.Find("TxtTitle", True)(0).Text)
+            End Using
+        Finally
+            File.Delete(P.FileName)
         End Try
     End Sub
 
