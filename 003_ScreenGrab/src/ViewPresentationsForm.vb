@@ -124,9 +124,9 @@ Public Class ViewPresentationsForm
             Me.LblHeading1Font.Text = F.Name
 
             ' Runs last so the Finally in BindCurrentPresentation clears the HasChanged set by the
-            ' font labels' TextChanged above. A Nothing presentation also hides the edit tab and
-            ' disables Save.
-            Me.CurrentPresentation = Nothing
+            ' font labels' TextChanged above. It keeps the presentation SetSelectedPresentation
+            ' chose before showing; Nothing hides the edit tab and disables Save.
+            Me.CurrentPresentation = Me.CurrentPresentation
         Catch ex As Exception
             Trace.WriteLine(ex.ToString)
         End Try
@@ -318,13 +318,15 @@ Public Class ViewPresentationsForm
             Catch
             End Try
 
-            Dim F As Canvas2 = Main.InitialiseCanvas(DrawableImg.Img)
+            ' Made here, not shown by Main.InitialiseCanvas and hidden again: Mono's ShowDialog
+            ' disables every open form, a hidden one too, which left the canvas deaf to the mouse.
+            Dim F As New Canvas2
+            AddHandler F.ViewPresentations, AddressOf Main.ViewPresentations
+            F.InitialiseCanvas(DrawableImg.Img)
             F.Pic = DrawablePic
             F.OriginalImage = DrawableImg.Img
             F.Width = DrawableImg.Img.Width
             F.Height = DrawableImg.Img.Height
-            F.Hide()
-            ' ShowDialog throws on a form that is already visible, so the canvas is hidden first.
             F.ShowDialog(Me)
             F.Dispose()
             ' Rebinds with no argument so the control re-reads the edited data.
@@ -715,6 +717,7 @@ Public Class ViewPresentationsForm
             If F IsNot Nothing Then F.Dispose()
         End Try
         Me.LblBodyFont.Font = NF
+        Me.LblBodyFont.Text = NF.Name
     End Sub
 
     Private Sub LstPresentations_Paint(ByVal Obj As Object, ByVal E As System.Windows.Forms.PaintEventArgs) Handles LstPresentations.Paint
@@ -742,6 +745,7 @@ Public Class ViewPresentationsForm
             If F IsNot Nothing Then F.Dispose()
         End Try
         Me.LblHeading1Font.Font = NF
+        Me.LblHeading1Font.Text = NF.Name
     End Sub
 
 #End Region
