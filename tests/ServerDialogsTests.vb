@@ -8,7 +8,7 @@ Imports System.Text
 ''' </summary>
 Public Class ServerDialogsTests
 
-    Private Shared Function Find(ByVal F As Form, ByVal Name As String) As Control
+    Friend Shared Function Find(ByVal F As Form, ByVal Name As String) As Control
         Return F.Controls.Find(Name, True)(0)
     End Function
 

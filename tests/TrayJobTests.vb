@@ -5,10 +5,6 @@
 ''' </summary>
 Public Class TrayJobTests
 
-    Private Shared Function Find(ByVal F As Form, ByVal Name As String) As Control
-        Return F.Controls.Find(Name, True)(0)
-    End Function
-
     <Fact>
     Public Sub ThumbnailGeneratorWritesEachQueuedImageNamedByPrefixAndSuffix()
         ScreenGrab.Main.MyLicense = New ScreenGrabLicense.GraphicsKitLicenseValidator()
@@ -23,14 +19,14 @@ Public Class TrayJobTests
             Using F As New ScreenGrab.ThumbnailForm()
                 WordExportTests.MessagesShownBy(Sub() F.Show())
                 Assert.Equal("", F.LoadFileForProcessing(Source, True))
-                Find(F, "TxtDestinationFolder").Text = Dest
-                CType(Find(F, "RadPrefix"), RadioButton).Checked = True
-                Find(F, "TxtPrefix").Text = "tn_"
-                Find(F, "TxtSuffix").Text = "_s"
-                CType(Find(F, "ChkForceWidth"), CheckBox).Checked = True
-                CType(Find(F, "ChkForceHeight"), CheckBox).Checked = False
-                Find(F, "TxtWidth").Text = "100"
-                Dim Shown As System.Collections.Generic.List(Of String) = WordExportTests.MessagesShownBy(Sub() CType(Find(F, "BtnGenerate2"), Button).PerformClick())
+                ServerDialogsTests.Find(F, "TxtDestinationFolder").Text = Dest
+                CType(ServerDialogsTests.Find(F, "RadPrefix"), RadioButton).Checked = True
+                ServerDialogsTests.Find(F, "TxtPrefix").Text = "tn_"
+                ServerDialogsTests.Find(F, "TxtSuffix").Text = "_s"
+                CType(ServerDialogsTests.Find(F, "ChkForceWidth"), CheckBox).Checked = True
+                CType(ServerDialogsTests.Find(F, "ChkForceHeight"), CheckBox).Checked = False
+                ServerDialogsTests.Find(F, "TxtWidth").Text = "100"
+                Dim Shown As System.Collections.Generic.List(Of String) = WordExportTests.MessagesShownBy(Sub() CType(ServerDialogsTests.Find(F, "BtnGenerate2"), Button).PerformClick())
                 Assert.Equal("Your thumbnails have been saved to " & Dest, Assert.Single(Shown))
             End Using
             Using Thumb As Image = Image.FromFile(Path.Combine(Dest, "tn_photo_s.png"))
@@ -48,18 +44,18 @@ Public Class TrayJobTests
         Dim S As New ScreenGrab.ScreenGrabSettings
         Using F As New ScreenGrab.SettingsForm(S)
             F.Show()
-            CType(Find(F, "ChkFullScreen"), CheckBox).Checked = True
-            CType(Find(F, "RadZoomTool"), RadioButton).Checked = True
-            CType(Find(F, "RadShiftAndPrintScreen"), RadioButton).Checked = True
-            CType(Find(F, "BtnOkay"), Button).PerformClick()
+            CType(ServerDialogsTests.Find(F, "ChkFullScreen"), CheckBox).Checked = True
+            CType(ServerDialogsTests.Find(F, "RadZoomTool"), RadioButton).Checked = True
+            CType(ServerDialogsTests.Find(F, "RadShiftAndPrintScreen"), RadioButton).Checked = True
+            CType(ServerDialogsTests.Find(F, "BtnOkay"), Button).PerformClick()
         End Using
         Assert.Equal("True", S.GetSetting(ScreenGrab.ScreenGrabSettings.Keys.DisplayFullWindow, ""))
         Assert.Equal("True", S.GetSetting(ScreenGrab.ScreenGrabSettings.Keys.RequireShiftKey, ""))
         Using F As New ScreenGrab.SettingsForm(S)
             F.Show()
-            Assert.True(CType(Find(F, "ChkFullScreen"), CheckBox).Checked)
-            Assert.True(CType(Find(F, "RadZoomTool"), RadioButton).Checked)
-            Assert.True(CType(Find(F, "RadShiftAndPrintScreen"), RadioButton).Checked)
+            Assert.True(CType(ServerDialogsTests.Find(F, "ChkFullScreen"), CheckBox).Checked)
+            Assert.True(CType(ServerDialogsTests.Find(F, "RadZoomTool"), RadioButton).Checked)
+            Assert.True(CType(ServerDialogsTests.Find(F, "RadShiftAndPrintScreen"), RadioButton).Checked)
         End Using
     End Sub
 
