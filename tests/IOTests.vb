@@ -62,6 +62,30 @@ Public Class KeyboardListenerTests
             Assert.Equal(Screen.PrimaryScreen.Bounds.Size, Img.Size)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub PrintScreenPressedOnTheDisplayReachesTheHookOnItsThreadWithShift()
+        ' vkCode, LLKHF_UP, the thread the hook ran on, Shift's state inside the hook
+        Dim Listener As New KeyboardListener
+        AddHandler Listener.KeyPressed, Sub(H As KeyboardListener.KBDLLHOOKSTRUCT) Events.Add(New Integer() {H.vkCode, H.flags And &H80, Thread.CurrentThread.ManagedThreadId, KeyboardListener.GetAsyncKeyState(Keys.ShiftKey)})
+        Listener.HookKeyboard()
+        Try
+            Process.Start("xdotool", "keydown shift key Print keyup shift").WaitForExit()
+            Dim Until As Date = Now.AddSeconds(10)
+            While Events.Count < 2 AndAlso Now < Until
+                Application.DoEvents()
+            End While
+        Finally
+            Listener.UnhookKeyboard()
+        End Try
+        Assert.Equal(2, Events.Count)
+        Dim Hooking As Integer = Thread.CurrentThread.ManagedThreadId
+        Assert.All(Events, Sub(E) Assert.Equal(New Integer() {CInt(Keys.PrintScreen), Hooking}, New Integer() {E(0), E(2)}))
+        Assert.All(Events, Sub(E) Assert.NotEqual(0, E(3)))
+        Assert.Equal(0, Events(0)(1))
+        Assert.NotEqual(0, Events(1)(1))
+        Assert.Equal(0, KeyboardListener.GetAsyncKeyState(Keys.ShiftKey))
+    End Sub
 End Class
 
 Public Class FileTraceListenerTests

@@ -40,8 +40,12 @@ Public Class KeyboardListener
     ' Held here while hooked: the native side keeps only a pointer to it.
     Private HookProc As LowLevelKeyboardProc
     Private HookHandle As IntPtr
+    ' Made on the thread that hooks: a hook call arriving on another thread runs on this one, as on Windows.
+    Private HookThread As Control
 
     Public Sub HookKeyboard()
+        HookThread = New Control
+        HookThread.CreateControl()
         HookProc = AddressOf OnHook
         HookHandle = SetWindowsHookEx(WH_KEYBOARD_LL, HookProc, Marshal.GetHINSTANCE(GetType(KeyboardListener).Module), 0)
     End Sub
@@ -61,6 +65,7 @@ Public Class KeyboardListener
     End Sub
 
     Private Function OnHook(ByVal nCode As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As IntPtr
+        If HookThread.InvokeRequired Then Return CType(HookThread.Invoke(HookProc, nCode, wParam, lParam), IntPtr)
         If nCode >= 0 Then
             RaiseEvent KeyPressed(CType(Marshal.PtrToStructure(lParam, GetType(KBDLLHOOKSTRUCT)), KBDLLHOOKSTRUCT))
         End If
