@@ -43,4 +43,32 @@ Public Class EditorJobTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The editor menu's "Edit selected item" holds copies of the selected item's own menu: for a
+    ''' comment only the comment's items, with its style checked, and a copy does what its
+    ''' original does.
+    ''' </summary>
+    <Fact>
+    Public Sub EditSelectedItemShowsTheSelectedCommentsItemsAndChangesItsStyle()
+        Dim Canvas As New ScreenGrab.Canvas2
+        Canvas.InitialiseCanvas(Nothing)
+        Canvas.LoadCanvas(New Bitmap(64, 48))
+        Dim C As New SydaRa.Graphics.Drawable.DrawableComment("note", 10, 10, 40, 30, Color.Red.ToArgb)
+        Canvas.Pic.Add(C)
+        Canvas.Pic.SelectedDrawable = C
+        GetType(ContextMenu).GetMethod("OnPopup", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Canvas.CMToolbox, New Object() {EventArgs.Empty})
+        Dim Shown As New ArrayList
+        Dim Style As MenuItem = Nothing
+        For Each MI As MenuItem In Canvas.MIEditSelectedItem.MenuItems
+            If MI.Visible Then Shown.Add(MI.Text)
+            If MI.Text = "Comment Style" Then Style = MI
+        Next
+        Assert.Equal(New String() {"&Delete", "Bring to &Front", "Send to &Back", "-", "Add Point", "Comment Style", "Change Color..."}, Shown.ToArray(GetType(String)))
+        ' Arrow, the comment's style, is checked; Speech Bubble is not.
+        Assert.Equal({True, False}, {Style.MenuItems(0).Checked, Style.MenuItems(1).Checked})
+        Style.MenuItems(1).PerformClick()
+        Assert.Equal(SydaRa.Graphics.Drawable.DrawableComment.CommentTypes.SpeechBubble, C.CommentType)
+        GC.SuppressFinalize(Canvas)
+    End Sub
+
 End Class

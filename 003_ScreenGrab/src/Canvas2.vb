@@ -878,12 +878,11 @@ Public Class Canvas2
             If Not Temp Is Nothing Then
                 Me.MIEditSelectedItem.Visible = True
                 Me.MISpacerEditSelectedItem.Visible = True
-                ' MergeMenu copies CMSelectedItem's items into the submenu. Doing it only while
-                ' the submenu is empty stops them being added again on every popup.
-                If Me.MIEditSelectedItem.MenuItems.Count = 0 Then
-                    Me.MIEditSelectedItem.MergeMenu(Me.CMSelectedItem)
-                End If
                 Me.SetEditMenuVisibility()
+                ' MergeMenu copies CMSelectedItem's items into the submenu. Mono's copies keep the
+                ' visibility and checks of copy time, so they are made again on every popup.
+                Me.MIEditSelectedItem.MenuItems.Clear()
+                Me.MIEditSelectedItem.MergeMenu(Me.CMSelectedItem)
             End If
 
             ' Undo is enabled only when its stack holds a snapshot.
@@ -1404,9 +1403,9 @@ Public Class Canvas2
             Dim D As Drawable.Drawable = Me.Pic.SelectedDrawable
             If Not D Is Nothing AndAlso D.GetType Is GetType(Drawable.DrawableComment) Then
                 Dim CommentType As Drawable.DrawableComment.CommentTypes
-                If sender Is MICommentTypeArrow Then
+                If CType(sender, MenuItem).Text = MICommentTypeArrow.Text Then
                     CommentType = Drawable.DrawableComment.CommentTypes.Arrow
-                ElseIf sender Is MICommentTypeSpeechBubble Then
+                ElseIf CType(sender, MenuItem).Text = MICommentTypeSpeechBubble.Text Then
                     CommentType = Drawable.DrawableComment.CommentTypes.SpeechBubble
                 End If
                 CType(D, Drawable.DrawableComment).CommentType = CommentType
@@ -1744,11 +1743,11 @@ Public Class Canvas2
 
     Private Sub MISetLabelSize_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MISetSmallLabels.Click, MISetMediumLabels.Click, MISetLargeLabels.Click
         Dim Size As Drawable.DrawableLabel.LabelSize
-        If sender Is MISetSmallLabels Then
+        If CType(sender, MenuItem).Text = MISetSmallLabels.Text Then
             Size = Drawable.DrawableLabel.LabelSize.Half
-        ElseIf sender Is MISetMediumLabels Then
+        ElseIf CType(sender, MenuItem).Text = MISetMediumLabels.Text Then
             Size = Drawable.DrawableLabel.LabelSize.Slightly
-        ElseIf sender Is MISetLargeLabels Then
+        ElseIf CType(sender, MenuItem).Text = MISetLargeLabels.Text Then
             Size = Drawable.DrawableLabel.LabelSize.Full
         Else
             Exit Sub
