@@ -85,6 +85,7 @@ Public Class HistoryJobTests
         Dim P As New ScreenGrab.Presentation With {.Title = "Chosen " & Guid.NewGuid().ToString("N"), .IsNew = True}
         P.Save(False)
         Try
+            Assert.EndsWith("_" & P.LastModified.ToString("yyyyMMddHHmmss") & ".sgp", P.FileName) ' 24-hour time
             Using F As New ScreenGrab.ViewPresentationsForm
                 F.BindPresentations()
                 F.SetSelectedPresentation(P.FileName)

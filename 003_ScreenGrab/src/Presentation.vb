@@ -53,7 +53,7 @@ Public Class Presentation
         Main.AppendChild(xd.ImportNode(MainNode, True))
         If (IsNew) Then
             ' A title of "Demo" gives "Demo_" plus 14 timestamp digits and ".sgp".
-            FileName = Path.Combine(GetRootPath().FullName, Title & "_" & LastModified.ToString("yyyyMMddhhmmss") & ".sgp")
+            FileName = Path.Combine(GetRootPath().FullName, Title & "_" & LastModified.ToString("yyyyMMddHHmmss") & ".sgp")
         End If
         xd.Save(FileName)
 
