@@ -9,11 +9,11 @@
  * async state changes; GetAsyncKeyState answers from the keys seen going down and up. For the
  * Print Screen key it first does what Windows does: it puts a capture of the X screen on the X
  * clipboard (imagemagick's import piped into xclip, which stays in the background serving it).
- * Keys pressed on the X display named in DISPLAY reach the hooks too, as on Windows: with the first
- * hook it starts a thread that records the display's key events (the X RECORD extension, which sees
- * keys that a window manager grabs), passes Print Screen down and up to the hooks as VK_SNAPSHOT,
- * on that thread, and keeps the Shift keys' state for GetAsyncKeyState(VK_SHIFT). Without a
- * display the thread does not start.
+ * Keys pressed on the X display named in DISPLAY reach the hooks too, as on Windows: while a hook
+ * is installed, a thread records the display's key events (the X RECORD extension, which sees keys
+ * that a window manager grabs), passes Print Screen down and up to the hooks as VK_SNAPSHOT, on
+ * that thread, and keeps the Shift keys' state for GetAsyncKeyState(VK_SHIFT). Without a display
+ * the thread does not start.
  * There is no sound device here: sndPlaySoundA reports the file it was asked to play and returns
  * FALSE, as the real call does when it cannot play.
  */
