@@ -46,7 +46,7 @@ Public Class EditorJobTests
     ''' <summary>
     ''' The editor menu's "Edit selected item" holds copies of the selected item's own menu: for a
     ''' comment only the comment's items, with its style checked, and a copy does what its
-    ''' original does.
+    ''' original does. Cancelling Change Color leaves the colour as it was.
     ''' </summary>
     <Fact>
     Public Sub EditSelectedItemShowsTheSelectedCommentsItemsAndChangesItsStyle()
@@ -58,16 +58,27 @@ Public Class EditorJobTests
         Canvas.Pic.SelectedDrawable = C
         GetType(ContextMenu).GetMethod("OnPopup", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Canvas.CMToolbox, New Object() {EventArgs.Empty})
         Dim Shown As New ArrayList
-        Dim Style As MenuItem = Nothing
+        Dim Style As MenuItem = Nothing, ChangeColor As MenuItem = Nothing
         For Each MI As MenuItem In Canvas.MIEditSelectedItem.MenuItems
             If MI.Visible Then Shown.Add(MI.Text)
             If MI.Text = "Comment Style" Then Style = MI
+            If MI.Text = "Change Color..." Then ChangeColor = MI
         Next
         Assert.Equal(New String() {"&Delete", "Bring to &Front", "Send to &Back", "-", "Add Point", "Comment Style", "Change Color..."}, Shown.ToArray(GetType(String)))
         ' Arrow, the comment's style, is checked; Speech Bubble is not.
         Assert.Equal({True, False}, {Style.MenuItems(0).Checked, Style.MenuItems(1).Checked})
         Style.MenuItems(1).PerformClick()
         Assert.Equal(SydaRa.Graphics.Drawable.DrawableComment.CommentTypes.SpeechBubble, C.CommentType)
+        Using CancelColorDialog As New Timer With {.Interval = 300}
+            AddHandler CancelColorDialog.Tick, Sub()
+                                                   For Each F As Form In New ArrayList(Application.OpenForms)
+                                                       If F.Text = "Color" Then F.Close()
+                                                   Next
+                                               End Sub
+            CancelColorDialog.Start()
+            ChangeColor.PerformClick()
+        End Using
+        Assert.Equal(CStr(Color.Red.ToArgb), C.BorderPen.ColorARG)
         GC.SuppressFinalize(Canvas)
     End Sub
 

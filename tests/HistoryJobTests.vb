@@ -55,25 +55,40 @@ Public Class HistoryJobTests
         Return P
     End Function
 
+    ''' <summary>Shows Load Screenshot and waits until it lists the files; Loaded gets the path of what it loads.</summary>
+    Private Shared Function ShowLoadScreenshot(ByVal Loaded As Action(Of String)) As ScreenGrab.LoadScreenshotForm
+        Dim F As New ScreenGrab.LoadScreenshotForm
+        AddHandler F.LoadPicture, Sub(XDoc, PathToDataSource) Loaded(PathToDataSource)
+        F.Show()
+        Dim Files As Control = F.Controls.Find("PnlFiles", True)(0)
+        Dim Until As Date = Date.Now.AddSeconds(20)
+        While Files.Controls.Count = 0 AndAlso Date.Now < Until
+            Application.DoEvents()
+        End While
+        Return F
+    End Function
+
     <Fact>
     Public Sub LoadScreenshotListsTheNewestFirstAndLoadsTheSelectedOne()
         Dim Older As String = SaveShot("29990101000000.bbs", Date.Now.AddDays(1))
         Dim Newer As String = SaveShot("29990102000000.bbs", Date.Now.AddDays(2))
         Dim Loaded As String = Nothing
         Try
-            Using F As New ScreenGrab.LoadScreenshotForm
-                AddHandler F.LoadPicture, Sub(XDoc, PathToDataSource) Loaded = PathToDataSource
-                F.Show()
+            Using F As ScreenGrab.LoadScreenshotForm = ShowLoadScreenshot(Sub(Path) Loaded = Path)
                 Dim Files As Control = F.Controls.Find("PnlFiles", True)(0)
-                Dim Until As Date = Date.Now.AddSeconds(20)
-                While Files.Controls.Count = 0 AndAlso Date.Now < Until
-                    Application.DoEvents()
-                End While
                 Assert.Equal(Newer, CType(Files.Controls(0), ScreenGrab.FilePreview).FileName)
                 Assert.Equal(Older, CType(Files.Controls(1), ScreenGrab.FilePreview).FileName)
                 CType(F.Controls.Find("BtnOkay", True)(0), Button).PerformClick()
             End Using
             Assert.Equal(Newer, Loaded)
+            ' Deleting the selected screenshot leaves nothing selected, so Load loads nothing.
+            Loaded = Nothing
+            Using F As ScreenGrab.LoadScreenshotForm = ShowLoadScreenshot(Sub(Path) Loaded = Path)
+                WordExportTests.MessagesShownBy(Sub() CType(F.Controls.Find("BtnDelete", True)(0), Button).PerformClick(), "Yes")
+                Assert.False(File.Exists(Newer))
+                CType(F.Controls.Find("BtnOkay", True)(0), Button).PerformClick()
+            End Using
+            Assert.Null(Loaded)
         Finally
             File.Delete(Older)
             File.Delete(Newer)

@@ -32,14 +32,19 @@ Public Class WordExportTests
         Return P
     End Function
 
-    ''' <summary>Runs Act while a timer closes each message box it shows; returns their texts.</summary>
-    Friend Shared Function MessagesShownBy(ByVal Act As Action) As System.Collections.Generic.List(Of String)
+    ''' <summary>Runs Act while a timer closes each message box it shows, or presses its Answer button; returns their texts.</summary>
+    Friend Shared Function MessagesShownBy(ByVal Act As Action, Optional ByVal Answer As String = Nothing) As System.Collections.Generic.List(Of String)
         Dim Shown As New System.Collections.Generic.List(Of String)
         Dim T As New Timer With {.Interval = 200}
         AddHandler T.Tick, Sub()
                                For Each F As Form In New ArrayList(Application.OpenForms)
                                    Dim Text As Reflection.FieldInfo = F.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                                   If Text IsNot Nothing Then Shown.Add(CStr(Text.GetValue(F))) : F.Close()
+                                   If Text Is Nothing Then Continue For
+                                   Shown.Add(CStr(Text.GetValue(F)))
+                                   If Answer Is Nothing Then F.Close() : Continue For
+                                   For Each B As Control In F.Controls
+                                       If B.Text.Replace("&", "") = Answer Then CType(B, Button).PerformClick()
+                                   Next
                                Next
                            End Sub
         T.Start()

@@ -334,7 +334,9 @@ Public Class Canvas2
         ' pixels. The loop stops once the size drops below 11, so the smallest font is 10 points
         ' even if the text still overflows.
         While S.Width > (ImgWidth - 10)
+            Dim LargerFont As Font = F
             F = New Font("Century Gothic", F.Size - 1, Drawing.FontStyle.Bold, GraphicsUnit.Point, CType(0, Byte))
+            LargerFont.Dispose()
             S = G.MeasureString(strWaterMark, F)
             If F.Size < 11 Then Exit While
         End While
@@ -362,6 +364,7 @@ Public Class Canvas2
         G.DrawString(strWaterMark, F, BrushSolid, R, SF)
 
         F.Dispose()
+        SF.Dispose()
         BrushSolid.Dispose()
     End Sub
 
@@ -417,10 +420,6 @@ Public Class Canvas2
         Dim P As Point
         P = Me.PBCanvas.PointToClient(Cursor.Position)
         Try
-            ' While a drag is in progress only PBCanvas_MouseMoveEdit should run. PBCanvas_MouseUp
-            ' swaps the handlers back and re-adds this one in its Finally. Removing a handler that
-            ' is not attached does nothing.
-            RemoveHandler Me.PBCanvas.MouseMove, AddressOf PBCanvas_MouseMoveNotEdit
             Me.Pic.SelectObjectAt(P.X, P.Y, True)
             Me.PBCanvas.Refresh()
         Catch ex As Exception
@@ -511,7 +510,10 @@ Public Class Canvas2
 
                     ' These two handlers exist only between a press and its release, and
                     ' PBCanvas_MouseUp removes both. They are added last, so a failure earlier in
-                    ' this block leaves no drag running.
+                    ' this block leaves no drag running. While a drag is in progress only
+                    ' PBCanvas_MouseMoveEdit should run; PBCanvas_MouseUp re-adds the hover handler
+                    ' in its Finally. Removing a handler that is not attached does nothing.
+                    RemoveHandler Me.PBCanvas.MouseMove, AddressOf PBCanvas_MouseMoveNotEdit
                     AddHandler Me.PBCanvas.MouseMove, AddressOf PBCanvas_MouseMoveEdit
                     AddHandler Me.PBCanvas.MouseUp, AddressOf PBCanvas_MouseUp
                 Catch ex As Exception
@@ -561,6 +563,7 @@ Public Class Canvas2
             R.Union(OldBounds)
             R.Union(NewBounds)
             Me.PBCanvas.Invalidate(R)
+            R.Dispose()
         Catch ex As Exception
             Trace.WriteLine(ex.ToString)
         End Try
@@ -935,7 +938,7 @@ Public Class Canvas2
                 Me.MIDelete.Visible = True
                 Me.MIBringToFront.Visible = True
                 Me.MISendToBack.Visible = True
-                Me.MIDelete.Visible = True
+                Me.MIDelete.Enabled = True
 
                 ' Index 0 is the base screenshot, so an item at index 1 is already as far back as
                 ' it can go. Send to back is offered only from index 2 upward, matching the depth
@@ -1209,7 +1212,7 @@ Public Class Canvas2
                     BMP.Save(FileName, ImgFormat)
                     ' Saving to a file puts the file on the clipboard as a file drop rather than
                     ' as a bitmap.
-                    DO1.SetData(DataFormats.FileDrop, True, New String() {FileName.Replace("\", "\\")})
+                    DO1.SetData(DataFormats.FileDrop, True, New String() {FileName})
                     If Not BMP Is Nothing Then BMP.Dispose()
                 Else
                     DO1.SetData(DataFormats.Bitmap, True, BMP)
@@ -1219,11 +1222,15 @@ Public Class Canvas2
                 Clipboard.SetDataObject(DO1, True)
                 If Not BMP Is Nothing Then BMP.Dispose()
             Catch ex As Exception
+                ' A file that was not written is reported as such, not as a clipboard failure.
+                If FileName <> "" AndAlso Not IO.File.Exists(FileName) Then Throw
                 MsgBox("The image could not be saved to the clipboard. Please try again")
             End Try
 
         Catch ex As Exception
             Trace.WriteLine(ex.ToString)
+            ' Email and thumbnail report the failure themselves and stop.
+            If Not CloseAfter Then Throw
             MsgBox("Your image could not be saved: " & ex.Message, MsgBoxStyle.OKOnly, Main.ApplicationTitle)
         Finally
             If Not SS Is Nothing Then SS.Dispose()
@@ -1249,7 +1256,7 @@ Public Class Canvas2
 
         ' Every item except MICreateNewPresentation is removed, with its handler detached, before
         ' one item per presentation is added. This keeps handlers from being attached twice.
-        For Each MI In Me.MISaveToPresentation.MenuItems
+        For Each MI In New ArrayList(Me.MISaveToPresentation.MenuItems)
             If MI IsNot Me.MICreateNewPresentation Then
                 RemoveHandler MI.Click, AddressOf OnAddToPresentation
                 Me.MISaveToPresentation.MenuItems.Remove(MI)
@@ -1299,6 +1306,7 @@ Public Class Canvas2
             Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
             Dim NewFileName As String
             NewFileName = Me.SaveToDisk
+            If NewFileName Is Nothing Then Throw New Exception("the screenshot could not be saved")
             Dim PresentationItem As New Presentation.PresentationItem
             PresentationItem.PathToXDoc = NewFileName
             ' Each new item goes one place after the last item. The first item in an empty
@@ -1546,7 +1554,7 @@ Public Class Canvas2
         Dim CD As System.Windows.Forms.ColorDialog
         Try
             CD = New System.Windows.Forms.ColorDialog
-            CD.ShowDialog()
+            If CD.ShowDialog() <> DialogResult.OK Then Exit Sub
             Me.SetCurrentColor(CD.Color.ToArgb)
             Me.FrmToolbox.CurrentColor = CD.Color.ToArgb
         Catch ex As Exception
@@ -1616,7 +1624,7 @@ Public Class Canvas2
 
                 ' Substring(2) drops the alpha byte from the eight-digit hex: opaque red FFFF0000
                 ' gives FF0000.
-                Me.CtlColorSummary.BindData(Colour, "#" & Hex(Colour.ToArgb).Substring(2) & ", A:" & Colour.A & " R:" & Colour.R & " G:" & Colour.G & " B:" & Colour.B & ", HUE:" & Colour.GetHue & ", SAT:" & Colour.GetSaturation & ", BRIGHT:" & Colour.GetBrightness)
+                Me.CtlColorSummary.BindData(Colour, "#" & Hex(Colour.ToArgb).PadLeft(8, "0"c).Substring(2) & ", A:" & Colour.A & " R:" & Colour.R & " G:" & Colour.G & " B:" & Colour.B & ", HUE:" & Colour.GetHue & ", SAT:" & Colour.GetSaturation & ", BRIGHT:" & Colour.GetBrightness)
 
                 ' The summary sits 10 pixels right of and above the cursor. It is offset by the
                 ' canvas position so it follows when the canvas is scrolled.
@@ -1635,7 +1643,7 @@ Public Class Canvas2
             Dim C As Color = Me.CtlColorSummary.CurrentColor
             Dim S As String
             If sender Is MICPCopyHex Then
-                S = Hex(C.ToArgb).Substring(2)
+                S = Hex(C.ToArgb).PadLeft(8, "0"c).Substring(2)
             ElseIf sender Is MICPCopyARGB Then
                 S = CStr(C.ToArgb)
             ElseIf sender Is MICPCopyBrightness Then

@@ -127,9 +127,9 @@ Public Class ColorPickerForm
         TxtBrightness.Text = C.GetBrightness()
         TxtSaturation.Text = C.GetSaturation()
         TxtHue.Text = C.GetHue()
-        ' Hex of ToArgb gives eight digits when alpha is 0x10 or more; dropping the first two
+        ' Hex of ToArgb, padded to eight digits for an alpha below 0x10; dropping the first two
         ' removes alpha, e.g. -65536 gives "FFFF0000", then "FF0000".
-        TxtHex.Text = Hex(C.ToArgb).Substring(2)
+        TxtHex.Text = Hex(C.ToArgb).PadLeft(8, "0"c).Substring(2)
     End Sub
 
     Public Function SaveCurrentColor() As System.Drawing.Color
@@ -174,6 +174,7 @@ Public Class ColorPickerForm
             Return PnlColor.BackColor
         Catch EX As Exception
             Trace.WriteLine(EX.ToString)
+            Return PnlColor.BackColor
         End Try
     End Function
 

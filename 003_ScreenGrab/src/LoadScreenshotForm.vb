@@ -150,6 +150,9 @@ Public Class LoadScreenshotForm
             End If
         Catch ex As Exception
             Cursor.Current = Cursors.Default
+            Trace.WriteLine("Could not list screenshots: " & ex.ToString())
+            Me.PanelMessage = "Your screenshots could not be listed: " & ex.Message
+            Me.PnlFiles.Invalidate()
         End Try
     End Sub
 
@@ -219,6 +222,8 @@ Public Class LoadScreenshotForm
 
                     'Remove the file from the display list
                     Me.PnlFiles.Controls.Remove(Me.SelectedItem)
+                    Me.SelectedItem.Dispose()
+                    Me.SelectedItem = Nothing
                     Me.PnlFiles.Refresh()
                 Catch Ex As Exception
                     MsgBox("Your file could not be deleted: " & Ex.Message)
@@ -277,6 +282,7 @@ Public Class LoadScreenshotForm
                 SF.Alignment = StringAlignment.Center
                 e.Graphics.DrawString(Me.PanelMessage, Me.Font, SolidBrush, New RectangleF(0, 150, Me.PnlFiles.Width, 400), SF)
                 SolidBrush.Dispose()
+                SF.Dispose()
             End If
 
         Catch ex As Exception

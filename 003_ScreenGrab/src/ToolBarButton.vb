@@ -91,7 +91,7 @@ Partial Public Class ToolBarButton
             ' The image is drawn at the top-left corner whatever ImageAlign says.
             If Me.Image IsNot Nothing Then pevent.Graphics.DrawImage(Me.Image, New PointF(0, 0))
             If Not Me.ClientRectangle.IsEmpty Then
-                If CurrentPen IsNot Nothing Then pevent.Graphics.DrawRectangle(CurrentPen, Me.ClientRectangle)
+                If CurrentPen IsNot Nothing Then pevent.Graphics.DrawRectangle(CurrentPen, 0, 0, Me.ClientRectangle.Width - 1, Me.ClientRectangle.Height - 1)
             End If
         Catch
         End Try

@@ -112,6 +112,7 @@ Public Class ToolboxForm
                 PnlColor.BackColor = CD.Color
                 RaiseEvent SetColor(CD.Color.ToArgb)
             End If
+            CD.Dispose()
         Catch ex As Exception
         End Try
     End Sub

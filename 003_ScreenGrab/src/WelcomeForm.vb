@@ -36,11 +36,10 @@ Public Class WelcomeForm
 
 
     ''' <summary>
-    ''' Handles Click, so every click stores True and closes the form; this never clears the
-    ''' setting.
+    ''' Handles Click, so every click stores the box's new state and closes the form.
     ''' </summary>
     Private Sub ChkHideDisplay_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ChkHideDisplay.Click
-        ScreenGrab.Main.Settings.SetSetting(ScreenGrabSettings.Keys.HideWelcome, CStr(True))
+        ScreenGrab.Main.Settings.SetSetting(ScreenGrabSettings.Keys.HideWelcome, CStr(ChkHideDisplay.Checked))
         Me.Close()
     End Sub
 
