@@ -46,6 +46,9 @@ Public Class SydaRaTests
             Dim Back As Sample = CType(Serialization.LoadObjectFromDisk(GetType(Sample), FileName, "root"), Sample)
             Assert.Equal("shot", Back.Name)
             Assert.Equal(3, Back.Count)
+            ' Accented text comes back as it was written.
+            Serialization.SaveObjectToDisk(New Sample With {.Name = "café grüße"}, FileName, "root")
+            Assert.Equal("café grüße", CType(Serialization.LoadObjectFromDisk(GetType(Sample), FileName, "root"), Sample).Name)
             ' Plain XML is read as it is.
             File.WriteAllText(FileName, Serialization.SerializeToXDoc(S).OuterXml)
             Assert.Equal(3, CType(Serialization.LoadObjectFromDisk(GetType(Sample), FileName), Sample).Count)
@@ -80,13 +83,16 @@ Public Class SydaRaTests
     Public Sub ParseReadsCssAndHtmlAttributesAndResolvesUrls()
         Assert.Equal("20px", Text.Parse.GetCSSAttribute("width", "height: 10px; width: 20px"))
         Assert.Equal("", Text.Parse.GetCSSAttribute("color", "width:20px"))
+        Assert.Equal("300px", Text.Parse.GetCSSAttribute("max-width", "width:20px; max-width: 300px"))
         Assert.Throws(Of Exception)(Function() Text.Parse.GetCSSAttribute("width", "img {width:2px}"))
         Assert.Equal("a.png", Text.Parse.GetHTMLAttribute("src", "<IMG SRC='A.png' width=3>"))
         Assert.Equal("3", Text.Parse.GetHTMLAttribute("width", "<img src='a.png' width=3>"))
         Assert.Equal("", Text.Parse.GetHTMLAttribute("alt", "<img src='a.png'>"))
         Assert.Equal("http://site.test/a/img/c.png", Text.Parse.GetFullUrl("http://site.test/a/b/page.html", "../img/c.png"))
-        Assert.Equal("http://site.test/a/b/c.png", Text.Parse.GetFullUrl("http://site.test/a/b/page.html", "/c.png"))
+        Assert.Equal("http://site.test/c.png", Text.Parse.GetFullUrl("http://site.test/a/b/page.html", "/c.png"))
         Assert.Equal("http://other.test/x.png", Text.Parse.GetFullUrl("http://site.test/", "http://other.test/x.png"))
+        Assert.Equal("https://other.test/x.png", Text.Parse.GetFullUrl("http://site.test/a/page.html", "https://other.test/x.png"))
+        Assert.Equal("https://site.test/a/img/c.png", Text.Parse.GetFullUrl("https://site.test/a/page.html", "img/c.png"))
     End Sub
 
     <Fact>
@@ -104,6 +110,8 @@ Public Class SydaRaTests
         Assert.True(SydaRa.Regex.ValidateEmail("someone@example.com"))
         Assert.False(SydaRa.Regex.ValidateEmail("someone.example.com"))
         Assert.False(SydaRa.Regex.ValidateEmail("someone@example"))
+        Assert.False(SydaRa.Regex.ValidateEmail("someone@example.com please"))
+        Assert.True(SydaRa.Regex.ValidateEmail("someone@example.online"))
     End Sub
 
     <Fact>

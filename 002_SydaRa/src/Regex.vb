@@ -1,6 +1,6 @@
 Public Class Regex
     Public Shared Function ValidateEmail(ByVal Email As String) As Boolean
-        Return System.Text.RegularExpressions.Regex.IsMatch(Email, "([a-zA-Z0-9_\-\.]+)@([a-zA-Z0-9_\-\.]+)\.([a-zA-Z]{2,5})")
+        Return System.Text.RegularExpressions.Regex.IsMatch(Email, "^([a-zA-Z0-9_\-\.]+)@([a-zA-Z0-9_\-\.]+)\.([a-zA-Z]{2,})$")
     End Function
 
 End Class

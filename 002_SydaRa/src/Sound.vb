@@ -9,7 +9,7 @@ Public Class Sound
         buttonclick
     End Enum
     Private Declare Function sndPlaySound Lib "winmm.dll" Alias "sndPlaySoundA" _
-        (ByVal lpszFileName As String, ByVal uFlags As Long) As Long
+        (ByVal lpszFileName As String, ByVal uFlags As Integer) As Integer
 
     ''' <summary>
     ''' Private so callers go through Play. The sound runs on its own thread so the caller is not

@@ -120,7 +120,7 @@ Public Class ASCII
     ' This function will take a string, convert it to a byte array
     ' and encrypt it.
     Public Function Encrypt(ByVal plainText As String) As String
-        Dim textConverter As New ASCIIEncoding
+        Dim textConverter As New UTF8Encoding
         Dim inputInBytes As Byte() = textConverter.GetBytes(plainText)
 
         Dim provider As New TripleDESCryptoServiceProvider()

@@ -151,7 +151,11 @@ Public Class Serialization
 
             'convert back to byte array from base 64 encoded data
             Dim ms As New MemoryStream(Convert.FromBase64String(sImageData))
-            Dim bImage As Bitmap = Bitmap.FromStream(ms)
+            Dim Loaded As Image = Bitmap.FromStream(ms)
+            ' GDI+ reads an image from its stream for as long as the image lives, so a copy is
+            ' returned, which no longer needs the stream closed below.
+            Dim bImage As Bitmap = New Bitmap(Loaded)
+            Loaded.Dispose()
             ms.Close()
             Return bImage ' just dump the data in
         Catch ex As Exception

@@ -11,7 +11,7 @@ Public Module Parse
             Throw New Exception("The style tag parameter appears to be a complete CSS style.  Please pass only the style details stored between the {...} tags of the style you wish to parse")
         End If
 
-        Dim NewS As String = System.Text.RegularExpressions.Regex.Replace(CssStyle, "(?<pre>.*(;|\s|^))" & AttributeName & "[^:]*:(?<" & AttributeName & ">[^;]+)(;|$)(?<post>.*)", "${" & AttributeName & "}")
+        Dim NewS As String = System.Text.RegularExpressions.Regex.Replace(CssStyle, "(?<pre>.*(;|\s|^))" & AttributeName & "[^:]*:(?<value>[^;]+)(;|$)(?<post>.*)", "${value}")
 
         If NewS = CssStyle Then Return ""
         Return NewS
@@ -29,6 +29,7 @@ Public Module Parse
         Dim FirstCharacter As Char = s.Chars(0)
         If FirstCharacter = """"c Or FirstCharacter = "'"c Then 'The html was formated like <a href="index.html">
             s = s.Substring(1) 'Remove the " or ' at the beginning
+            If s.IndexOf(FirstCharacter) = -1 Then Return "" 'no closing quote: the markup is cut short
             s = s.Substring(0, s.IndexOf(FirstCharacter)) 'Everything now up to the next ' or " is the href
         Else 'The html was probably formated like <a href=index.html>
             'Cut off everything at the first whitespace or '>'
@@ -46,13 +47,16 @@ Public Module Parse
         URLWhereHrefFound = URLWhereHrefFound.ToLower()
         PossibilyRelativeHref = PossibilyRelativeHref.ToLower()
 
-        If PossibilyRelativeHref.IndexOf("http://") <> -1 Then Return PossibilyRelativeHref 'already an absolute href
+        If PossibilyRelativeHref.IndexOf("http://") <> -1 Or PossibilyRelativeHref.IndexOf("https://") <> -1 Then Return PossibilyRelativeHref 'already an absolute href
 
+        Dim RootRelative As Boolean = PossibilyRelativeHref.StartsWith("/")
         If PossibilyRelativeHref.StartsWith("/") Then PossibilyRelativeHref = PossibilyRelativeHref.Substring(1) 'remove / from the beginning...if there is one
 
-        Dim temp As String = URLWhereHrefFound.Replace("http://", "")
+        Dim Scheme As String = IIf(URLWhereHrefFound.StartsWith("https://"), "https://", "http://")
+        Dim temp As String = URLWhereHrefFound.Replace(Scheme, "")
+        If RootRelative AndAlso temp.IndexOf("/") <> -1 Then temp = temp.Substring(0, temp.IndexOf("/") + 1) 'a root-relative href keeps only the host
         If temp.IndexOf("/") <> -1 Then
-            URLWhereHrefFound = "http://" + temp.Substring(0, temp.LastIndexOf("/")) 'get rid of the filename itself
+            URLWhereHrefFound = Scheme + temp.Substring(0, temp.LastIndexOf("/")) 'get rid of the filename itself
         End If
         Do While PossibilyRelativeHref.StartsWith("../")
             PossibilyRelativeHref = PossibilyRelativeHref.Substring(3)
