@@ -53,6 +53,20 @@ Public Class ScreenGrabFormsTests
     End Sub
 
     <Fact>
+    Public Sub NamingDialogOkTellsItsCallerTheNameIsConfirmed()
+        Using D As New ScreenGrab.SpecifyScreenshotTypeForm(""), T As New Timer With {.Interval = 200}
+            AddHandler T.Tick, Sub()
+                                   T.Stop()
+                                   D.Controls("TxtFilename").Text = "shot.png"
+                                   CType(D.Controls("BtnOk"), Button).PerformClick()
+                               End Sub
+            T.Start()
+            Assert.Equal(DialogResult.OK, D.ShowDialog())
+            Assert.Equal("shot.png", D(False))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CheckLicenseWithARefusedKeyKeepsTheTrial()
         Dim Validator As New ScreenGrabLicense.GraphicsKitLicenseValidator
         ' A key that does not decode: Validate refuses it without a message.

@@ -39,6 +39,47 @@ Public Class TrayJobTests
     End Sub
 
     <Fact>
+    Public Sub ThumbnailGeneratorTakesAMetafileAndGeneratesAgainAfterAnInvalidSize()
+        ScreenGrab.Main.MyLicense = New ScreenGrabLicense.GraphicsKitLicenseValidator()
+        Dim Dir As String = Path.Combine(Path.GetTempPath(), "thumbs-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Dir)
+        Using B As New Bitmap(400, 300)
+            B.Save(Path.Combine(Dir, "photo.png"), Imaging.ImageFormat.Png)
+        End Using
+        ' A placeable Windows metafile, 400 x 300, with one red rectangle.
+        File.WriteAllBytes(Path.Combine(Dir, "drawing.wmf"), Convert.FromBase64String("183GmgAAAAAAAJABLAGgBQAAAAANUgEACQAAAygAAAABAAcAAAAAAAUAAAALAgAAAAAFAAAADAIsAZABBwAAAPwCAAD/AAAAAAAEAAAALQEAAAcAAAAbBPoAXgEyADIAAwAAAAAA"))
+        Try
+            Using F As New ScreenGrab.ThumbnailForm()
+                WordExportTests.MessagesShownBy(Sub() F.Show())
+                Assert.Equal("", F.LoadFileForProcessing(Path.Combine(Dir, "photo.png"), True))
+                Assert.Equal("", F.LoadFileForProcessing(Path.Combine(Dir, "drawing.wmf"), True))
+                ServerDialogsTests.Find(F, "TxtDestinationFolder").Text = Dir
+                CType(ServerDialogsTests.Find(F, "RadAutoRename"), RadioButton).Checked = True
+                CType(ServerDialogsTests.Find(F, "ChkForceWidth"), CheckBox).Checked = False
+                CType(ServerDialogsTests.Find(F, "ChkForceHeight"), CheckBox).Checked = True
+                ServerDialogsTests.Find(F, "TxtHeight").Text = "75"
+                ' The second image gets a size of its own, left at 0 x 0: Generate stops there.
+                CType(ServerDialogsTests.Find(F, "LstPendingImages"), ListView).Items(1).Selected = True
+                CType(ServerDialogsTests.Find(F, "RadUseSpecificSize"), RadioButton).Checked = True
+                Dim Generate As Button = CType(ServerDialogsTests.Find(F, "BtnGenerate2"), Button)
+                Assert.Contains("Please enter a specific size", Assert.Single(WordExportTests.MessagesShownBy(Sub() Generate.PerformClick())))
+                ' With the size given, the next Generate writes both images.
+                ServerDialogsTests.Find(F, "TxtSpecificWidth").Text = "40"
+                ServerDialogsTests.Find(F, "TxtSpecificHeight").Text = "30"
+                Assert.Equal("Your thumbnails have been saved to " & Dir, Assert.Single(WordExportTests.MessagesShownBy(Sub() Generate.PerformClick())))
+            End Using
+            Using Thumb As Image = Image.FromFile(Path.Combine(Dir, "1.png"))
+                Assert.Equal(New Size(100, 75), Thumb.Size)
+            End Using
+            Using Thumb As Image = Image.FromFile(Path.Combine(Dir, "2.wmf"))
+                Assert.Equal(New Size(40, 30), Thumb.Size)
+            End Using
+        Finally
+            Directory.Delete(Dir, True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub SettingsOkStoresTheOptionsAndTheNextOpeningShowsThem()
         ScreenGrab.Main.MyLicense = New ScreenGrabLicense.GraphicsKitLicenseValidator()
         Dim S As New ScreenGrab.ScreenGrabSettings

@@ -120,6 +120,7 @@ Partial Public Class SpecifyScreenshotTypeForm
             Return
         End If
 
+        Me.DialogResult = DialogResult.OK
         Me.Close()
     End Sub
 

@@ -12,6 +12,11 @@ Partial Class ThumbnailForm
                 Me.RemoveOwnedForm(FrmLoadScreenshot)
                 FrmLoadScreenshot.Dispose()
             End If
+
+            ' The queued images stay usable until the form goes, even after a Generate that stopped.
+            For Each lvi As ListViewItem In LstPendingImages.Items
+                CType(lvi.Tag, PendingImage).Dispose()
+            Next
         End If
         MyBase.Dispose(disposing)
     End Sub

@@ -198,7 +198,11 @@ Public Class ThumbnailForm
                 Dim lvi As New ListViewItem(fInfo.Name)
                 Dim newImage As New PendingImage
                 newImage.OriginalFileName = fInfo.FullName
-                newImage.Img = Image.FromFile(fInfo.FullName)
+                ' Copied into a bitmap: a .wmf loads as a metafile, and the loaded file stays
+                ' locked until disposed, which would stop a thumbnail replacing its source.
+                Using Loaded As Image = Image.FromFile(fInfo.FullName)
+                    newImage.Img = New Bitmap(Loaded)
+                End Using
                 lvi.Tag = newImage
 
                 LstPendingImages.Items.Add(lvi)
@@ -272,6 +276,7 @@ Public Class ThumbnailForm
             Dim NewImage As Image = PendingImg.Img.GetThumbnailImage(PendingImg.Img.Width / divisor, PendingImg.Img.Height / divisor, Nothing, Nothing)
 
             'Else set the preview image
+            If Not PBPreview.Image Is Nothing Then PBPreview.Image.Dispose()
             PBPreview.Image = NewImage
             PBPreview.Visible = True
 
@@ -296,7 +301,7 @@ Public Class ThumbnailForm
         Try
             fbd = New FolderBrowserDialog
             If Not fName = "" Then fbd.SelectedPath = fName
-            fbd.ShowDialog()
+            If fbd.ShowDialog() <> DialogResult.OK Then Exit Sub
 
             'Set destination folder
             TxtDestinationFolder.Text = fbd.SelectedPath
@@ -528,10 +533,7 @@ Public Class ThumbnailForm
 
                     Dim imgFormat As Drawing.Imaging.ImageFormat = SydaRa.Graphics.Library.GetImageFormat(System.IO.Path.GetExtension(FileName))
                     img.Save(FileName, imgFormat)
-
-                    ' Releases the source bitmap once its thumbnail is saved. Image.FromFile keeps
-                    ' the source file locked until then.
-                    pI.Dispose()
+                    img.Dispose()
                 Catch ex As Exception
                     ErrorString.Append(FileName & ": " & ex.Message)
                 End Try
@@ -591,6 +593,7 @@ Public Class ThumbnailForm
         Try
             For Each lvi As ListViewItem In LstPendingImages.SelectedItems
                 LstPendingImages.Items.Remove(lvi)
+                CType(lvi.Tag, PendingImage).Dispose()
             Next
             BindPreview()
         Catch ex As Exception
@@ -712,7 +715,7 @@ Public Class ThumbnailForm
                 dialog = New SpecifyScreenshotTypeForm("")
                 dialog(False) = LastFilesOpened
                 dialog.Img = img
-                dialog.ShowDialog()
+                If dialog.ShowDialog() <> DialogResult.OK Then Exit Sub
                 ' An empty name cancels the load. Finally still disposes the dialog.
                 If dialog(False) = "" Then Exit Sub
 
