@@ -1684,8 +1684,8 @@ Public Class Canvas2
         Try
             S = New SpecifyScreenshotTypeForm("Please specify how you would like your image to be formatted when sent via email")
             S(True) = Main.Settings.GetSetting(ScreenGrabSettings.Keys.Email_PreviousFileName, "")
-            S.ShowDialog()
-            ' An empty name cancels. The name is remembered as the next suggestion.
+            If S.ShowDialog() <> DialogResult.OK Then Exit Sub
+            ' Cancel or an empty name cancels. The name is remembered as the next suggestion.
             If S(False) = "" Then Exit Sub
 
             FileName = S(False)
@@ -1779,7 +1779,7 @@ Public Class Canvas2
         Try
             S = New SpecifyScreenshotTypeForm("Please specify how you would like your image to be formatted when sent via email")
             S(True) = Main.Settings.GetSetting(ScreenGrabSettings.Keys.Email_PreviousFileName, "")
-            S.ShowDialog()
+            If S.ShowDialog() <> DialogResult.OK Then Exit Sub
             If S(False) = "" Then Exit Sub
 
             FileName = S(False)
