@@ -88,4 +88,78 @@ Public Class TrayJobTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The web page window fetches the address as typed, sizes images from typed and untyped style
+    ''' sheets by any of their class names, changes its controls on its own thread, and queues only
+    ''' the images whose HTML size differs from their own.
+    ''' </summary>
+    <Fact>
+    Public Sub WebPageQueuesTheImagesItsHtmlResizes()
+        Dim Files As New Hashtable From {
+            {"/Page.html", "<html><head><style type=""text/css"">.thumb { width: 60px; height: 30px }</style><link rel=""stylesheet"" href=""main.css""></head>" &
+                "<body><img src=""photo.png"" width=""100""><img src=""small.png"" class=""frame thumb""><img src=""wide.png"" class=""Wide""></body></html>"},
+            {"/main.css", ".Wide { width: 100px; height: 50px }"},
+            {"/photo.png", New Size(100, 50)}, {"/small.png", New Size(120, 60)}, {"/wide.png", New Size(200, 100)}}
+        Dim Port As Integer = DownloadThreadTests.FreePort()
+        Dim Server As New System.Net.HttpListener
+        Server.Prefixes.Add("http://127.0.0.1:" & Port & "/")
+        Server.Start()
+        Dim ServerThread As New System.Threading.Thread(Sub()
+                                                            Try
+                                                                Do
+                                                                    Dim C As System.Net.HttpListenerContext = Server.GetContext()
+                                                                    Dim Item As Object = Files(C.Request.Url.AbsolutePath)
+                                                                    Dim Data As New MemoryStream
+                                                                    If TypeOf Item Is String Then
+                                                                        Data.Write(Text.Encoding.ASCII.GetBytes(CStr(Item)), 0, Len(Item))
+                                                                    ElseIf TypeOf Item Is Size Then
+                                                                        Using B As New Bitmap(CType(Item, Size).Width, CType(Item, Size).Height)
+                                                                            B.Save(Data, Imaging.ImageFormat.Png)
+                                                                        End Using
+                                                                    Else
+                                                                        C.Response.StatusCode = 404
+                                                                    End If
+                                                                    ' Sent without a length, so the progress bar hides until each download ends.
+                                                                    C.Response.SendChunked = True
+                                                                    C.Response.OutputStream.Write(Data.ToArray(), 0, Data.Length)
+                                                                    C.Response.Close()
+                                                                Loop
+                                                            Catch
+                                                            End Try
+                                                        End Sub)
+        ServerThread.IsBackground = True
+        ServerThread.Start()
+        ' The history holds the address in lower case, as typed before.
+        ScreenGrab.Main.Settings.SetSetting(ScreenGrab.ScreenGrabSettings.Keys.Thumb_UrlHistory, "<url>http://127.0.0.1:" & Port & "/page.html")
+        Dim UIThread As Integer = System.Threading.Thread.CurrentThread.ManagedThreadId
+        Dim Threads As New System.Collections.Generic.List(Of Integer)
+        Dim Queued As New System.Collections.Generic.List(Of String)
+        Try
+            Using F As New ScreenGrab.ParseWebPageImagesForm(Sub(PI As ScreenGrab.ThumbnailForm.PendingImage) Queued.Add(PI.OriginalFileName & " " & PI.OverrideImageSize.Width & "x" & PI.OverrideImageSize.Height))
+                ' Typed before the history is listed: setting the text of a list holding it would pick it.
+                ServerDialogsTests.Find(F, "DrpURL").Text = "http://127.0.0.1:" & Port & "/Page.html"
+                F.Show()
+                AddHandler ServerDialogsTests.Find(F, "ProgressBar").VisibleChanged, Sub() Threads.Add(System.Threading.Thread.CurrentThread.ManagedThreadId)
+                Assert.Empty(WordExportTests.MessagesShownBy(Sub() CType(ServerDialogsTests.Find(F, "BtnDownload"), Button).PerformClick()))
+                Dim Sizes As New ArrayList
+                For Each P As Control In ServerDialogsTests.Find(F, "PnlImages").Controls
+                    Sizes.Add(P.Controls.Find("LblImageDimensions", True)(0))
+                    AddHandler CType(Sizes(Sizes.Count - 1), Label).TextChanged, Sub() Threads.Add(System.Threading.Thread.CurrentThread.ManagedThreadId)
+                Next
+                Dim Until As Date = Now.AddSeconds(20)
+                Do While Now < Until AndAlso Array.Exists(Sizes.ToArray(), Function(L) Not L.Text.StartsWith("Width"))
+                    Application.DoEvents()
+                    System.Threading.Thread.Sleep(20)
+                Loop
+                Assert.Equal(3, Sizes.Count)
+                ' The bar hid and showed again for the page and the style sheet, and each preview took its size.
+                Assert.Equal(New Integer() {UIThread, UIThread, UIThread, UIThread, UIThread, UIThread, UIThread}, Threads)
+                Assert.Empty(WordExportTests.MessagesShownBy(Sub() CType(ServerDialogsTests.Find(F, "BtnThumbnail"), Button).PerformClick()))
+            End Using
+            Assert.Equal(New String() {"small.png 60x30", "wide.png 100x50"}, Queued)
+        Finally
+            Server.Stop()
+        End Try
+    End Sub
+
 End Class

@@ -41,10 +41,9 @@ Partial Public Class ImagePreviewControl
 
     Sub BindData(ByVal SourceURL As String, ByVal ImgHTML As String, ByVal StyleSheets As ArrayList, ByVal BaseHref As String)
         Try
-            ' Lowercasing affects everything read from the tag, including the src, so URL and
-            ' FileName are lowercase too. Line feeds become spaces so that attributes split across
-            ' lines are still found.
-            ImgHTML = ImgHTML.ToLower.Replace(vbLf, " ")
+            ' The tag is not lowercased here, since a path on the server can be case-sensitive.
+            ' Line feeds become spaces so that attributes split across lines are still found.
+            ImgHTML = ImgHTML.Replace(vbLf, " ")
             URL = Parse.GetHTMLAttribute("src", ImgHTML)
             FileName = URL
             FileName = System.IO.Path.GetFileName(URL)
@@ -110,11 +109,11 @@ Partial Public Class ImagePreviewControl
             Dim CssStyleIndex As Integer
             Dim FoundEntry As Boolean = False
             ' Stylesheets are scanned from last to first, so a class found in a later sheet wins
-            ' over the same class in an earlier one. Within one sheet, the first rule that sets
-            ' the attribute wins.
+            ' over the same class in an earlier one. Within one sheet, the first rule for any of
+            ' the tag's class names that sets the attribute wins; names match in any case.
             For CssStyleIndex = StyleSheets.Count - 1 To 0 Step -1
                 ssform = StyleSheets.Item(CssStyleIndex)
-                Dim CSSRegEx As New Text.RegularExpressions.Regex("(?<elementtype>[\w]*)\." & CssClass & "[\s]*{(?<style>[^}]+)}")
+                Dim CSSRegEx As New Text.RegularExpressions.Regex("(?<elementtype>[\w]*)\.(" & String.Join("|", Array.ConvertAll(Regex.Split(CssClass.Trim, "\s+"), AddressOf Regex.Escape)) & ")[\s]*{(?<style>[^}]+)}", RegexOptions.IgnoreCase)
                 Dim mt As Text.RegularExpressions.Match
                 Dim ElementType As String
                 Dim StyleDetails As String
@@ -165,8 +164,11 @@ Partial Public Class ImagePreviewControl
 
         Dim dl As New WebDownload.DownloadThread
         dl.DownloadUrl = URL
-        dl.CompleteCallback = AddressOf DownloadCompleteCallback
-        dl.ProgressCallback = AddressOf DownloadProgressCallback
+        ' The callbacks come on the download thread; they are posted to this (the window's) thread,
+        ' which owns the controls and the counters the progress panel paints.
+        Dim UI As SynchronizationContext = SynchronizationContext.Current
+        dl.CompleteCallback = Sub(D As WebDownload.DownloadThread) UI.Post(Sub() DownloadCompleteCallback(D), Nothing)
+        dl.ProgressCallback = Sub(SoFar As Integer, Total As Integer) UI.Post(Sub() DownloadProgressCallback(SoFar, Total), Nothing)
         Dim thrDownload As New Thread(AddressOf dl.Download)
         thrDownload.Start()
     End Sub
@@ -210,7 +212,7 @@ Partial Public Class ImagePreviewControl
                         LblAction.Text = "This image cannot be resized because the HTML dimensions have been specified as a percentage"
                     ElseIf Image.Width < HTMLSize.Width Or Image.Height < HTMLSize.Height Then
                         LblAction.Text = "This image should be recreated by a designer as it is smaller than the forced dimensions in the HTML, and the resulting stretch may be compromising the quality of the web page"
-                    ElseIf (Image.Width > HTMLSize.Width) Or (Image.Height > HTMLSize.Height) Then
+                    ElseIf (HTMLSize.Width > 0 And Image.Width > HTMLSize.Width) Or (HTMLSize.Height > 0 And Image.Height > HTMLSize.Height) Then
                         LblAction.Text = "This image should be resized because one or more HTML dimensions differ from the actual image dimensions"
                         ' Only the resize advice ticks the thumbnail box, and IsSelected reports
                         ' that box.
@@ -221,8 +223,12 @@ Partial Public Class ImagePreviewControl
                 End If
             Catch ex As Exception
                 System.Diagnostics.Trace.WriteLine(ex.ToString)
+                LblAction.Text = ex.Message
+                LblAction.ForeColor = Color.Red
             Finally
-                If Not ms Is Nothing Then
+                ' A loaded image reads from its stream for as long as it lives, so only a failed
+                ' load closes it.
+                If Not ms Is Nothing AndAlso Image Is Nothing Then
                     ms.Close()
                 End If
             End Try

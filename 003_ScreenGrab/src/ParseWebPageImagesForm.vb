@@ -106,11 +106,14 @@ Public Class ParseWebPageImagesForm
             Dim workThread As New Thread(AddressOf DL.Download)
             workThread.Start()
             LblDownloadStatus.Text = "Downloading " & URL
-            ' Lets the status label repaint before the thread blocks on WaitOne.
+            ' Lets the status label repaint before the wait.
             Application.DoEvents()
 
-            ' Blocks until DownloadCompleteCallback calls allDone.Set.
-            allDone.WaitOne()
+            ' Waits until DownloadCompleteCallback calls allDone.Set, handling the window's messages
+            ' meanwhile: the callbacks run through them. A click on the download button meanwhile
+            ' stops here.
+            Do Until allDone.WaitOne(50) : Application.DoEvents() : Loop
+            If UserAbort Then Exit Sub
 
             If DL.Err.Length > 0 Then
                 MsgBox(DL.Err.ToString())
@@ -136,10 +139,10 @@ Public Class ParseWebPageImagesForm
             Dim AllStyles As New ArrayList
 
             For Each styletag As Match In arrStyles
-                ' Only tags typed text/css with an href are downloaded. A style block typed
-                ' text/css with no href adds nothing. Untyped style blocks are kept as embedded
-                ' styles, and non-CSS link tags have an empty group and are ignored.
-                If Parse.GetHTMLAttribute("type", styletag.Value).ToLower = "text/css" Then
+                ' Link tags typed text/css or with rel="stylesheet" are downloaded from their href.
+                ' Style blocks, typed or not, are kept as embedded styles, and other link tags have
+                ' an empty group and are ignored.
+                If styletag.Result("${style}") = "" AndAlso (Parse.GetHTMLAttribute("type", styletag.Value).ToLower = "text/css" OrElse Parse.GetHTMLAttribute("rel", styletag.Value).ToLower = "stylesheet") Then
                     Dim cssHref As String = Parse.GetHTMLAttribute("href", styletag.Value)
                     If cssHref <> "" Then
                         Try
@@ -173,7 +176,8 @@ Public Class ParseWebPageImagesForm
                             ProgressBar.Minimum = 0 : ProgressBar.Maximum = 100 : ProgressBar.Value = 0
                             LblDownloadStatus.Text = "Downloading " & cssHref
                             Application.DoEvents()
-                            allDone.WaitOne()
+                            Do Until allDone.WaitOne(50) : Application.DoEvents() : Loop
+                            If UserAbort Then Exit Sub
                             If iDL.Err.Length > 0 Then
                                 txtCss.Text = iDL.Err.ToString()
                             Else
@@ -257,31 +261,33 @@ Public Class ParseWebPageImagesForm
     End Sub
 
     Private Sub BtnGetImages_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnDownload.Click
-        ' A click while GetPage is running only sets the flag and returns; no new download starts.
+        ' A click while GetPage is running only sets the flag and returns; no new download starts,
+        ' and GetPage stops once the download in progress ends.
         If Not UserAbort Then
             UserAbort = True
             Exit Sub
         End If
 
-        ' The whole address is lowercased, so history entries and the scheme check compare in
-        ' lowercase.
-        DrpURL.Text = Trim(DrpURL.Text).ToLower
-        If DrpURL.Text = "" Then
+        ' The address keeps its case, since a path or query can be case-sensitive, and is not
+        ' written back to the box: setting the box's text picks a history entry that differs only
+        ' in case. The scheme check ignores case.
+        Dim URL As String = Trim(DrpURL.Text)
+        If URL = "" Then
             MsgBox("Please enter the URL you would like to download")
         Else
             Try
                 ' Ensure starts with http:// or https://
-                If DrpURL.Text.StartsWith("http://") = False AndAlso DrpURL.Text.StartsWith("https://") = False Then
-                    DrpURL.Text = "http://" & DrpURL.Text
+                If URL.StartsWith("http://", StringComparison.OrdinalIgnoreCase) = False AndAlso URL.StartsWith("https://", StringComparison.OrdinalIgnoreCase) = False Then
+                    URL = "http://" & URL
                 End If
 
-                GetPage(DrpURL.Text)
+                GetPage(URL)
 
                 ' GetPage handles its own errors, so the address is remembered even when the page
                 ' failed to load.
-                If UrlHistory.Contains(DrpURL.Text) = False Then
-                    UrlHistory.Add(DrpURL.Text)
-                    DrpURL.Items.Add(DrpURL.Text)
+                If UrlHistory.Contains(URL) = False Then
+                    UrlHistory.Add(URL)
+                    DrpURL.Items.Add(URL)
                 End If
 
             Catch Ex As Exception
@@ -296,6 +302,8 @@ Public Class ParseWebPageImagesForm
     End Sub
 
     Private Sub DownloadProgressCallback(ByVal bytesSoFar As Integer, ByVal totalBytes As Integer)
+        ' The download thread's calls are passed to the window's thread, which owns the controls.
+        If InvokeRequired Then BeginInvoke(New DownloadThread.DownloadProgressHandler(AddressOf DownloadProgressCallback), bytesSoFar, totalBytes) : Return
         ' -1 means the total size is unknown, so the bar is hidden. The complete callback shows it
         ' again.
         If totalBytes <> -1 Then
@@ -308,6 +316,7 @@ Public Class ParseWebPageImagesForm
     End Sub
 
     Private Sub DownloadCompleteCallback(ByVal DL As DownloadThread)
+        If InvokeRequired Then BeginInvoke(New DownloadThread.DownloadCompleteHandler(AddressOf DownloadCompleteCallback), DL) : Return
         ProgressBar.Visible = True
         ProgressBar.Minimum = 0
         ProgressBar.Value = ProgressBar.Maximum
