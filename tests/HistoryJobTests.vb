@@ -100,4 +100,80 @@ Public Class HistoryJobTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub PresentationCreatorKeepsEachChangeTheUserMakes()
+        ScreenGrab.Main.MyLicense = New ScreenGrabLicense.GraphicsKitLicenseValidator()
+        Dim Shot As String = SaveShot("29990103000000.bbs", Date.Now)
+        Dim P As New ScreenGrab.Presentation With {.Title = "Kept " & Guid.NewGuid().ToString("N"), .IsNew = True}
+        P.AddItem(Shot, "first")
+        P.Save(False)
+        Dim Older As String = P.FileName
+        Try
+            ' Saved under a new title: the older version's file goes.
+            P.ExistingTitle = P.Title
+            P.Title &= " renamed"
+            P.Save(False)
+            Assert.False(File.Exists(Older))
+            Assert.True(File.Exists(P.FileName))
+            P.IsNew = False
+
+            Using F As New ScreenGrab.ViewPresentationsForm
+                Dim Row As Func(Of Control) = Function() F.Controls.Find("PnlItems", True)(0).Controls(0)
+                F.BindPresentations()
+                F.SetSelectedPresentation(P.FileName)
+                F.Show()
+                ' The row glides into place first; a press during the glide starts no drag.
+                Dim Until As Date = Date.Now.AddSeconds(10)
+                While Row().Top <> 2 AndAlso Date.Now < Until
+                    Application.DoEvents()
+                End While
+                Threading.Thread.Sleep(100)
+
+                ' A press on the picture's frame drags the row too; releasing there drops it.
+                Dim Dropped As Boolean = False
+                AddHandler CType(Row(), ScreenGrab.PresentationItemControl).FinishedDragging, Sub(C) Dropped = True
+                For Each Name As String In {"OnMouseDown", "OnMouseUp"}
+                    GetType(Control).GetMethod(Name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Row().Controls("FilePreview1"), New Object() {New MouseEventArgs(MouseButtons.Left, 1, 3, 3, 0)})
+                Next
+                Assert.True(Dropped)
+
+                ' Edited, the list shown again, and the same presentation opened from it with "Save
+                ' changes?" answered (closing the question is not No): it shows the edit just saved.
+                Row().Controls("TxtContent").Text = "first edited"
+                CType(F.Controls.Find("TabControl1", True)(0), TabControl).SelectedIndex = 0
+                Application.DoEvents()
+                For Each It As ListViewItem In CType(F.Controls.Find("LstPresentations", True)(0), ListView).Items
+                    It.Selected = CType(It.Tag, ScreenGrab.Presentation).FileName = P.FileName
+                Next
+                Assert.Equal("Save changes?", Assert.Single(WordExportTests.MessagesShownBy(Sub() GetType(ScreenGrab.ViewPresentationsForm).GetMethod("LoadSelectedPresentation", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F, Nothing))))
+                Assert.Equal("first edited", Row().Controls("TxtContent").Text)
+
+                ' The body font two sizes up, same name: closing asks to save.
+                Dim Body As Control = F.Controls.Find("LblBodyFont", True)(0)
+                Dim Size As Single = Body.Font.Size
+                Dim Pick As New Timer With {.Interval = 300}
+                AddHandler Pick.Tick, Sub()
+                                          For Each D As Form In Application.OpenForms
+                                              If D.Text <> "Font" Then Continue For
+                                              Pick.Stop()
+                                              For Each C As Control In D.Controls
+                                                  If TypeOf C Is ListBox AndAlso C.Text = CStr(Size) Then CType(C, ListBox).SelectedIndex += 2
+                                                  If C.Text = "OK" Then CType(C, Button).PerformClick()
+                                              Next
+                                              Exit For
+                                          Next
+                                      End Sub
+                Pick.Start()
+                GetType(ScreenGrab.ViewPresentationsForm).GetMethod("BtnFontBody_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F, New Object() {Nothing, EventArgs.Empty})
+                Pick.Dispose()
+                Assert.NotEqual(Size, Body.Font.Size)
+                Assert.Contains("Would you like to save your current presentation before closing?", WordExportTests.MessagesShownBy(Sub() F.Close()))
+            End Using
+        Finally
+            File.Delete(P.FileName)
+            File.Delete(Older)
+            File.Delete(Shot)
+        End Try
+    End Sub
+
 End Class

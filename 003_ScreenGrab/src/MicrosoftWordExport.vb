@@ -79,9 +79,10 @@ Public Class MicrosoftWordExport
         AddParagraph("")
         AddParagraph("")
 
-        ' Every item reuses this one file next to the executable. Each image is saved and inserted
-        ' before the next item overwrites it.
-        Dim imgPath As String = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(System.Windows.Forms.Application.ExecutablePath), "tempimage.jpg")
+        ' Every item reuses this one file in the user's temporary folder, which a standard user can
+        ' write to (the program's folder may not be). Each image is saved and inserted before the
+        ' next item overwrites it.
+        Dim imgPath As String = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "tempimage.jpg")
 
         'Loop through each presentation item, load the XML presentation item, then export this image
         For Each Item As Presentation.PresentationItem In Pres.PresentationItems

@@ -51,6 +51,8 @@ Public Class Presentation
 
         MainNode = Serialization.Serialize(Me, "")
         Main.AppendChild(xd.ImportNode(MainNode, True))
+        ' The file the earlier title was saved in; a new file name below leaves it behind.
+        Dim OldFileName As String = FileName
         If (IsNew) Then
             ' A title of "Demo" gives "Demo_" plus 14 timestamp digits and ".sgp".
             FileName = Path.Combine(GetRootPath().FullName, Title & "_" & LastModified.ToString("yyyyMMddHHmmss") & ".sgp")
@@ -61,9 +63,9 @@ Public Class Presentation
 
         ' This runs after the new file is written, so a failed delete still leaves the new copy
         ' saved.
-        If ExistingTitle <> "" AndAlso ExistingTitle <> Title Then
+        If ExistingTitle <> "" AndAlso ExistingTitle <> Title AndAlso OldFileName <> "" AndAlso OldFileName <> FileName Then
             Try
-                Dim fi As New IO.FileInfo(Path.Combine(GetRootPath().FullName, ExistingTitle))
+                Dim fi As New IO.FileInfo(OldFileName)
                 If fi.Exists Then fi.Delete()
             Catch e As Exception
                 Throw New Exception("Your presentation was saved but the older version (" & ExistingTitle & ") could not be removed. Please try deleting manually from " & GetRootPath().FullName)

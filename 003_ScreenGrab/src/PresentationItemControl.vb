@@ -124,7 +124,7 @@ Public Class PresentationItemControl
         End If
     End Sub
 
-    Private Sub PBDrag_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PBDrag.MouseMove
+    Private Sub PBDrag_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PBDrag.MouseMove, FilePreview1.MouseMove
         If Dragging = True Then
             Dim point2 As New Point()
             point2 = Me.Parent.PointToClient(Control.MousePosition)
@@ -137,7 +137,7 @@ Public Class PresentationItemControl
         End If
     End Sub
 
-    Private Sub PBDrag_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PBDrag.MouseUp
+    Private Sub PBDrag_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PBDrag.MouseUp, FilePreview1.MouseUp
         If Dragging = True Then
             Dragging = False
             ' An empty rectangle lifts any cursor clipping.

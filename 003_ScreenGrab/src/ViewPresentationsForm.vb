@@ -367,7 +367,9 @@ Public Class ViewPresentationsForm
                 ' A failed or refused save, such as a blank title, keeps the current presentation
                 ' open.
                 If SaveCurrentPresentation(True, True) = False Then Exit Sub
-                Me.CurrentPresentation = CType(Item.Tag, Presentation)
+                ' Taken by file name from the list as the save left it: the entry picked was read
+                ' before the save, so it lacks the edits just saved when it is the same file.
+                Me.SetSelectedPresentation(CType(Item.Tag, Presentation).FileName)
             End If
         Catch ex As Exception
             MsgBox("Your selection could not be modified: " & ex.Message)
@@ -716,6 +718,8 @@ Public Class ViewPresentationsForm
         Finally
             If F IsNot Nothing Then F.Dispose()
         End Try
+        ' A new size or style keeps the name, so the label's TextChanged would not flag it.
+        If Not NF.Equals(Me.LblBodyFont.Font) Then Me.HasChanged = True
         Me.LblBodyFont.Font = NF
         Me.LblBodyFont.Text = NF.Name
     End Sub
@@ -744,6 +748,7 @@ Public Class ViewPresentationsForm
         Finally
             If F IsNot Nothing Then F.Dispose()
         End Try
+        If Not NF.Equals(Me.LblHeading1Font.Font) Then Me.HasChanged = True
         Me.LblHeading1Font.Font = NF
         Me.LblHeading1Font.Text = NF.Name
     End Sub
