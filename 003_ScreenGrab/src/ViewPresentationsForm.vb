@@ -197,8 +197,13 @@ Public Class ViewPresentationsForm
                 Items = New System.Collections.ArrayList
                 ' The panel is emptied before the loop and controls are added only after it, so
                 ' PnlItems_Paint, which draws ItemsMessage only on an empty panel, can show the
-                ' progress text while items load.
+                ' progress text while items load. The old controls are disposed to free their
+                ' windows and pictures.
+                Dim OldItems As New System.Collections.ArrayList(Me.PnlItems.Controls)
                 Me.PnlItems.Controls.Clear()
+                For Each PIC In OldItems
+                    PIC.Dispose()
+                Next
                 Pos = 0
                 For Each I In CurrentPresentation.PresentationItems
                     Pos += 1
@@ -598,6 +603,7 @@ Public Class ViewPresentationsForm
             Next
             CurrentPresentation.PresentationItems.Remove(PIC.PI)
             Me.PnlItems.Controls.Remove(PIC)
+            PIC.Dispose()
             Me.HasChanged = True
         Catch ex As Exception
             MsgBox(ex.Message)
@@ -725,7 +731,7 @@ Public Class ViewPresentationsForm
     End Sub
 
     Private Sub LstPresentations_Paint(ByVal Obj As Object, ByVal E As System.Windows.Forms.PaintEventArgs) Handles LstPresentations.Paint
-        E.Graphics.DrawRectangle(New Pen(Color.Red), New Rectangle(20, 20, 20, 20))
+        E.Graphics.DrawRectangle(Pens.Red, New Rectangle(20, 20, 20, 20))
     End Sub
 
 
@@ -774,8 +780,8 @@ Public Class ViewPresentationsForm
                 ' reflect the latest saves.
                 BindPresentations()
             End If
-        Catch
-
+        Catch ex As Exception
+            MsgBox("Your presentations could not be listed: " & ex.Message)
         End Try
 
     End Sub
