@@ -197,8 +197,13 @@ Public Class ViewPresentationsForm
                 Items = New System.Collections.ArrayList
                 ' The panel is emptied before the loop and controls are added only after it, so
                 ' PnlItems_Paint, which draws ItemsMessage only on an empty panel, can show the
-                ' progress text while items load.
+                ' progress text while items load. The old controls are disposed to free their
+                ' windows and pictures.
+                Dim OldItems As New System.Collections.ArrayList(Me.PnlItems.Controls)
                 Me.PnlItems.Controls.Clear()
+                For Each PIC In OldItems
+                    PIC.Dispose()
+                Next
                 Pos = 0
                 For Each I In CurrentPresentation.PresentationItems
                     Pos += 1
@@ -367,7 +372,9 @@ Public Class ViewPresentationsForm
                 ' A failed or refused save, such as a blank title, keeps the current presentation
                 ' open.
                 If SaveCurrentPresentation(True, True) = False Then Exit Sub
-                Me.CurrentPresentation = CType(Item.Tag, Presentation)
+                ' Taken by file name from the list as the save left it: the entry picked was read
+                ' before the save, so it lacks the edits just saved when it is the same file.
+                Me.SetSelectedPresentation(CType(Item.Tag, Presentation).FileName)
             End If
         Catch ex As Exception
             MsgBox("Your selection could not be modified: " & ex.Message)
@@ -596,6 +603,7 @@ Public Class ViewPresentationsForm
             Next
             CurrentPresentation.PresentationItems.Remove(PIC.PI)
             Me.PnlItems.Controls.Remove(PIC)
+            PIC.Dispose()
             Me.HasChanged = True
         Catch ex As Exception
             MsgBox(ex.Message)
@@ -716,12 +724,14 @@ Public Class ViewPresentationsForm
         Finally
             If F IsNot Nothing Then F.Dispose()
         End Try
+        ' A new size or style keeps the name, so the label's TextChanged would not flag it.
+        If Not NF.Equals(Me.LblBodyFont.Font) Then Me.HasChanged = True
         Me.LblBodyFont.Font = NF
         Me.LblBodyFont.Text = NF.Name
     End Sub
 
     Private Sub LstPresentations_Paint(ByVal Obj As Object, ByVal E As System.Windows.Forms.PaintEventArgs) Handles LstPresentations.Paint
-        E.Graphics.DrawRectangle(New Pen(Color.Red), New Rectangle(20, 20, 20, 20))
+        E.Graphics.DrawRectangle(Pens.Red, New Rectangle(20, 20, 20, 20))
     End Sub
 
 
@@ -744,6 +754,7 @@ Public Class ViewPresentationsForm
         Finally
             If F IsNot Nothing Then F.Dispose()
         End Try
+        If Not NF.Equals(Me.LblHeading1Font.Font) Then Me.HasChanged = True
         Me.LblHeading1Font.Font = NF
         Me.LblHeading1Font.Text = NF.Name
     End Sub
@@ -769,8 +780,8 @@ Public Class ViewPresentationsForm
                 ' reflect the latest saves.
                 BindPresentations()
             End If
-        Catch
-
+        Catch ex As Exception
+            MsgBox("Your presentations could not be listed: " & ex.Message)
         End Try
 
     End Sub
