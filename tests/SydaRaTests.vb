@@ -85,7 +85,10 @@ Public Class SydaRaTests
         Assert.Equal("", Text.Parse.GetCSSAttribute("color", "width:20px"))
         Assert.Equal("300px", Text.Parse.GetCSSAttribute("max-width", "width:20px; max-width: 300px"))
         Assert.Throws(Of Exception)(Function() Text.Parse.GetCSSAttribute("width", "img {width:2px}"))
-        Assert.Equal("a.png", Text.Parse.GetHTMLAttribute("src", "<IMG SRC='A.png' width=3>"))
+        ' Names are found in any case; values and paths keep theirs.
+        Assert.Equal("A.png", Text.Parse.GetHTMLAttribute("src", "<IMG SRC='A.png' width=3>"))
+        Assert.Equal("20px", Text.Parse.GetCSSAttribute("width", "WIDTH: 20px"))
+        Assert.Equal("http://site.test/Site/Images/Logo.PNG", Text.Parse.GetFullUrl("HTTP://site.test/Site/Page.html", "Images/Logo.PNG"))
         Assert.Equal("3", Text.Parse.GetHTMLAttribute("width", "<img src='a.png' width=3>"))
         Assert.Equal("", Text.Parse.GetHTMLAttribute("alt", "<img src='a.png'>"))
         Assert.Equal("http://site.test/a/img/c.png", Text.Parse.GetFullUrl("http://site.test/a/b/page.html", "../img/c.png"))

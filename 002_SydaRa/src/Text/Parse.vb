@@ -11,7 +11,7 @@ Public Module Parse
             Throw New Exception("The style tag parameter appears to be a complete CSS style.  Please pass only the style details stored between the {...} tags of the style you wish to parse")
         End If
 
-        Dim NewS As String = System.Text.RegularExpressions.Regex.Replace(CssStyle, "(?<pre>.*(;|\s|^))" & AttributeName & "[^:]*:(?<value>[^;]+)(;|$)(?<post>.*)", "${value}")
+        Dim NewS As String = System.Text.RegularExpressions.Regex.Replace(CssStyle, "(?<pre>.*(;|\s|^))" & AttributeName & "[^:]*:(?<value>[^;]+)(;|$)(?<post>.*)", "${value}", RegexOptions.IgnoreCase)
 
         If NewS = CssStyle Then Return ""
         Return NewS
@@ -19,11 +19,11 @@ Public Module Parse
 
     Public Function GetHTMLAttribute(ByVal AttributeName As String, ByVal HTML As String) As String
         AttributeName = AttributeName.ToLower()
-        HTML = HTML.ToLower()
+        Dim LowerHTML As String = HTML.ToLower() 'the name is found in any case; the value keeps its case, as a path on a server can be case-sensitive
 
-        If HTML.IndexOf(AttributeName + "=") = -1 Then Return "" 'the href attribute probably isn't included in this link.
+        If LowerHTML.IndexOf(AttributeName + "=") = -1 Then Return "" 'the href attribute probably isn't included in this link.
 
-        Dim s As String = HTML.Substring(HTML.IndexOf(AttributeName + "=") + AttributeName.Length + 1) 'grab everything after the "HREF="
+        Dim s As String = HTML.Substring(LowerHTML.IndexOf(AttributeName + "=") + AttributeName.Length + 1) 'grab everything after the "HREF="
         If s = "" Then Return "" 'something went wrong
 
         Dim FirstCharacter As Char = s.Chars(0)
@@ -44,16 +44,14 @@ Public Module Parse
     End Function
 
     Public Function GetFullUrl(ByVal URLWhereHrefFound As String, ByVal PossibilyRelativeHref As String) As String
-        URLWhereHrefFound = URLWhereHrefFound.ToLower()
-        PossibilyRelativeHref = PossibilyRelativeHref.ToLower()
-
-        If PossibilyRelativeHref.IndexOf("http://") <> -1 Or PossibilyRelativeHref.IndexOf("https://") <> -1 Then Return PossibilyRelativeHref 'already an absolute href
+        'Only the scheme is compared in any case: a path on a server can be case-sensitive.
+        If PossibilyRelativeHref.ToLower().IndexOf("http://") <> -1 Or PossibilyRelativeHref.ToLower().IndexOf("https://") <> -1 Then Return PossibilyRelativeHref 'already an absolute href
 
         Dim RootRelative As Boolean = PossibilyRelativeHref.StartsWith("/")
         If PossibilyRelativeHref.StartsWith("/") Then PossibilyRelativeHref = PossibilyRelativeHref.Substring(1) 'remove / from the beginning...if there is one
 
-        Dim Scheme As String = IIf(URLWhereHrefFound.StartsWith("https://"), "https://", "http://")
-        Dim temp As String = URLWhereHrefFound.Replace(Scheme, "")
+        Dim Scheme As String = IIf(URLWhereHrefFound.ToLower().StartsWith("https://"), "https://", "http://")
+        Dim temp As String = System.Text.RegularExpressions.Regex.Replace(URLWhereHrefFound, Scheme, "", RegexOptions.IgnoreCase)
         If RootRelative AndAlso temp.IndexOf("/") <> -1 Then temp = temp.Substring(0, temp.IndexOf("/") + 1) 'a root-relative href keeps only the host
         If temp.IndexOf("/") <> -1 Then
             URLWhereHrefFound = Scheme + temp.Substring(0, temp.LastIndexOf("/")) 'get rid of the filename itself
