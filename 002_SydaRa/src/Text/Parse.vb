@@ -45,12 +45,12 @@ Public Module Parse
 
     Public Function GetFullUrl(ByVal URLWhereHrefFound As String, ByVal PossibilyRelativeHref As String) As String
         'Only the scheme is compared in any case: a path on a server can be case-sensitive.
-        If PossibilyRelativeHref.ToLower().IndexOf("http://") <> -1 Or PossibilyRelativeHref.ToLower().IndexOf("https://") <> -1 Then Return PossibilyRelativeHref 'already an absolute href
+        If PossibilyRelativeHref.IndexOf("http://", StringComparison.OrdinalIgnoreCase) <> -1 Or PossibilyRelativeHref.IndexOf("https://", StringComparison.OrdinalIgnoreCase) <> -1 Then Return PossibilyRelativeHref 'already an absolute href
 
         Dim RootRelative As Boolean = PossibilyRelativeHref.StartsWith("/")
-        If PossibilyRelativeHref.StartsWith("/") Then PossibilyRelativeHref = PossibilyRelativeHref.Substring(1) 'remove / from the beginning...if there is one
+        If RootRelative Then PossibilyRelativeHref = PossibilyRelativeHref.Substring(1) 'remove / from the beginning...if there is one
 
-        Dim Scheme As String = IIf(URLWhereHrefFound.ToLower().StartsWith("https://"), "https://", "http://")
+        Dim Scheme As String = IIf(URLWhereHrefFound.StartsWith("https://", StringComparison.OrdinalIgnoreCase), "https://", "http://")
         Dim temp As String = System.Text.RegularExpressions.Regex.Replace(URLWhereHrefFound, Scheme, "", RegexOptions.IgnoreCase)
         If RootRelative AndAlso temp.IndexOf("/") <> -1 Then temp = temp.Substring(0, temp.IndexOf("/") + 1) 'a root-relative href keeps only the host
         If temp.IndexOf("/") <> -1 Then
