@@ -411,7 +411,7 @@ Public Class ThumbnailForm
                 If pI.OverrideSize Then
                     ' Throwing here ends the whole loop in the outer Catch. Later images are
                     ' skipped, thumbnails already written stay on disk, settings are not saved and
-                    ' the form stays open.
+                    ' the form stays open with every image still queued, so Generate can run again.
                     If pI.OverrideImageSize.Width <= 0 OrElse pI.OverrideImageSize.Height <= 0 Then Throw New Exception("Please enter a specific size for " & pI.OriginalFileName & ", or use the default thumbnail dimensions")
                     specificWidth = pI.OverrideImageSize.Width
                     specificHeight = pI.OverrideImageSize.Height
