@@ -97,11 +97,11 @@ Public Class Serialization
     ''' </summary>
     Public Shared Function Deserialize(ByVal SourceXml As XmlElement, ByVal TargetType As Type) As Object
         Dim objSer As XmlSerializer = New XmlSerializer(TargetType)
-        Dim oo As Object
+        Dim Result As Object
         Dim reader As XmlNodeReader = New XmlNodeReader(SourceXml)
-        oo = objSer.Deserialize(reader)
+        Result = objSer.Deserialize(reader)
         objSer = Nothing
-        Return oo
+        Return Result
     End Function
 
     ''' <summary>
@@ -113,11 +113,11 @@ Public Class Serialization
             Dim ms As New MemoryStream 'top level object
             Dim bImage As Bitmap = New Bitmap(sImagePath)
             bImage.Save(ms, ImageFormat.Png)
-            Dim byteImage As String = Convert.ToBase64String(ms.ToArray())
+            Dim Base64Image As String = Convert.ToBase64String(ms.ToArray())
             ms.Flush()
             ms.Close()
             bImage.Dispose()
-            Return byteImage
+            Return Base64Image
         Catch ex As Exception
             Trace.WriteLine("Error serializing image: " & ex.ToString)
             Return String.Empty
@@ -132,9 +132,9 @@ Public Class Serialization
             bImage.Save(ms, ImageFormat.Png)
             Dim bData As Byte() = ms.ToArray()
             ms.Close()
-            Dim byteImage As String = Convert.ToBase64String(bData)
+            Dim Base64Image As String = Convert.ToBase64String(bData)
             bData = Nothing
-            Return byteImage
+            Return Base64Image
         Catch ex As Exception
             Return String.Empty
         End Try
@@ -147,7 +147,7 @@ Public Class Serialization
             If sImageData = "" Then Return Nothing
 
             ' the process we use is reverse where we encoded it then
-            ' decode it and place it in the image control
+            ' decode it back into a bitmap
 
             'convert back to byte array from base 64 encoded data
             Dim ms As New MemoryStream(Convert.FromBase64String(sImageData))
@@ -157,7 +157,7 @@ Public Class Serialization
             Dim bImage As Bitmap = New Bitmap(Loaded)
             Loaded.Dispose()
             ms.Close()
-            Return bImage ' just dump the data in
+            Return bImage
         Catch ex As Exception
             Return Nothing
         End Try
