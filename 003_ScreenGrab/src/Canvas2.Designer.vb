@@ -2,7 +2,6 @@ Partial Class Canvas2
 
     'Form overrides dispose to clean up the component list.
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
-        Me.IsRunning = False
         If disposing Then
             If Not (components Is Nothing) Then
                 components.Dispose()

@@ -23,7 +23,7 @@ Public Class Canvas2
         'This call is required by the Windows Form Designer.
         InitializeComponent()
 
-        ' KeyPreview lets the form see keys first, which PBCanvas_KeyDown relies on.
+        ' KeyPreview lets the form see keys first, which Canvas2_KeyDown relies on.
         Me.KeyPreview = True
         ' InitialiseCanvas sizes the form to the screen, which font autoscaling on Show must not stretch.
         Me.AutoScale = False
@@ -38,7 +38,6 @@ Public Class Canvas2
     Public Pic As Drawable.DrawablePicture
     Private Undo As UndoRedo
 
-    Private IsRunning As Boolean
     Public OriginalImage As Image
 
 
@@ -377,7 +376,6 @@ Public Class Canvas2
         ' Errors while painting are swallowed, so one failing object does not stop later paints.
         Try
             If Not Me.Pic Is Nothing Then
-                Dim StartTime As DateTime = DateTime.Now
                 Me.Pic.Draw(e.Graphics)
                 Dim DrawRectangle As System.Drawing.Rectangle = Me.Pic.GetBounds()
                 ' On screen the watermark covers the bounds of the whole picture, matching what
@@ -394,7 +392,7 @@ Public Class Canvas2
     ''' </summary>
     Private Sub SaveState()
         Try
-            Me.Undo.Save(CType(Me.Pic, Object))
+            Me.Undo.Save(Me.Pic)
         Catch ex As Exception
             Trace.WriteLine(ex.ToString)
         End Try
@@ -403,9 +401,9 @@ Public Class Canvas2
     Private Sub RevertState()
         Try
             ' A Nothing result leaves the current picture in place.
-            Dim Temp As Object = CType(Me.Undo.Undo(Me.Pic.GetType), Drawable.DrawablePicture)
-            If Not Temp Is Nothing Then
-                Me.Pic = CType(Temp, Drawable.DrawablePicture)
+            Dim Restored As Drawable.DrawablePicture = CType(Me.Undo.Undo(Me.Pic.GetType), Drawable.DrawablePicture)
+            If Not Restored Is Nothing Then
+                Me.Pic = Restored
                 Me.PBCanvas.Refresh()
             End If
         Catch ex As Exception
@@ -743,7 +741,6 @@ Public Class Canvas2
     ''' </summary>
     Private Function SaveToDisk() As String
         If Not Me.Pic Is Nothing Then
-            Dim P As String
             Dim X As New System.Xml.XmlDocument
             Try
                 '<SPRING CLEANING>
@@ -761,9 +758,9 @@ Public Class Canvas2
                         Dim Comp As New SydaRa.Forms.Comparers.FileInfoByDateComparer
                         Comp.SortOrder = System.Windows.Forms.SortOrder.Ascending
                         Files.Sort(Comp)
-                        Dim FileInfo As System.IO.FileInfo
-                        FileInfo = CType(Files(0), System.IO.FileInfo)
-                        FileInfo.Delete()
+                        Dim OldestFile As System.IO.FileInfo
+                        OldestFile = CType(Files(0), System.IO.FileInfo)
+                        OldestFile.Delete()
                     Catch ex As Exception
                         Trace.WriteLine("Could not delete file: " & ex.ToString)
                     End Try
@@ -799,7 +796,7 @@ Public Class Canvas2
                 Dim ThumbElement As System.Xml.XmlElement = X.CreateElement("thumbimage")
                 ScreenshotElement.AppendChild(ThumbElement)
 
-                ThumbElement.AppendChild(X.ImportNode(SydaRa.Objects.Serialization.Serialize(SydaRa.Objects.Serialization.BitmapToString(CType(Me.Pic.GenerateThumbnail(160, 130), Bitmap)), ""), True))
+                ThumbElement.AppendChild(X.ImportNode(SydaRa.Objects.Serialization.Serialize(SydaRa.Objects.Serialization.BitmapToString(Me.Pic.GenerateThumbnail(160, 130)), ""), True))
                 ' A picture gets its file name on its first save and keeps it, so later saves of
                 ' the same picture, such as Ctrl+S followed by closing, overwrite one file. The
                 ' name is the time to the second in yyyyMMddHHmmss form.
@@ -823,7 +820,7 @@ Public Class Canvas2
     ''' KeyPreview, set in the constructor, makes these keys arrive here even while the picture box
     ''' has focus.
     ''' </summary>
-    Private Sub PBCanvas_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
+    Private Sub Canvas2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         If e.Control Then
             Select Case e.KeyCode
                 Case Keys.Z
@@ -1047,7 +1044,7 @@ Public Class Canvas2
         Me.PenState = Drawable.DrawablePicture.PenStates.Comment
     End Sub
 
-    Private Sub MICrop_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MIMarquee.Click
+    Private Sub MIMarquee_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MIMarquee.Click
         Me.PenState = Drawable.DrawablePicture.PenStates.Marquee
     End Sub
 
@@ -1060,31 +1057,31 @@ Public Class Canvas2
     End Sub
 
     ''' <summary>
-    ''' Top supplies the outline, and Bottom is the base image cut to it. The marquee is removed
+    ''' Selection supplies the outline, and BaseImage is cut to it. The marquee is removed
     ''' afterwards.
     ''' </summary>
-    Public Sub CropScreenshot(ByVal Top As Drawable.Drawable, ByVal Bottom As Drawable.DrawableImg)
+    Public Sub CropScreenshot(ByVal Selection As Drawable.Drawable, ByVal BaseImage As Drawable.DrawableImg)
         Try
             System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
-            Dim Path As Drawing2D.GraphicsPath = Top.GetPath
+            Dim Path As Drawing2D.GraphicsPath = Selection.GetPath
             Dim Mat As New Drawing2D.Matrix
             ' Moves the outline into pixel coordinates of the base bitmap. Example: a base at
             ' (100, 50) and a marquee at (300, 200) give an outline starting at (200, 150).
-            Mat.Translate(-Bottom.X1, -Bottom.Y1)
+            Mat.Translate(-BaseImage.X1, -BaseImage.Y1)
             Path.Transform(Mat)
             Mat.Dispose()
 
-            Dim Temp As Bitmap = Library.Crop(CType(Bottom.Img, Bitmap), Path)
+            Dim Temp As Bitmap = Library.Crop(CType(BaseImage.Img, Bitmap), Path)
             ' When Crop yields nothing, the base image and the marquee are left unchanged.
             If Temp Is Nothing Then Exit Sub
 
             ' The cropped image is placed at the marquee's corner, so the kept area stays where it
             ' was on screen. Only X1 and Y1 move.
-            Bottom.X1 = Top.X1
-            Bottom.Y1 = Top.Y1
-            Bottom.Img = Temp
+            BaseImage.X1 = Selection.X1
+            BaseImage.Y1 = Selection.Y1
+            BaseImage.Img = Temp
 
-            Me.Pic.Remove(Top)
+            Me.Pic.Remove(Selection)
             Me.PBCanvas.Refresh()
         Finally
             Cursor.Current = System.Windows.Forms.Cursors.Default
@@ -1093,31 +1090,31 @@ Public Class Canvas2
     End Sub
 
     ''' <summary>
-    ''' The rectangle between Top's corners is blurred in Bottom's pixels, and Top is removed
-    ''' afterwards.
+    ''' The rectangle between Selection's corners is blurred in BaseImage's pixels, and Selection is
+    ''' removed afterwards.
     ''' </summary>
-    Public Sub BlurScreenshot(ByVal Top As Drawable.Drawable, ByVal Bottom As Drawable.DrawableImg)
+    Public Sub BlurScreenshot(ByVal Selection As Drawable.Drawable, ByVal BaseImage As Drawable.DrawableImg)
         Try
             System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
-            Dim Path As Drawing2D.GraphicsPath = Top.GetPath
+            Dim Path As Drawing2D.GraphicsPath = Selection.GetPath
             Dim Mat As New Drawing2D.Matrix
-            Mat.Translate(-Bottom.X1, -Bottom.Y1)
+            Mat.Translate(-BaseImage.X1, -BaseImage.Y1)
             Path.Transform(Mat)
             Mat.Dispose()
 
             Dim P1, P2 As Point
             ' These are the marquee corners in pixel coordinates of the base bitmap.
-            P1 = New Point(Top.X1 - Bottom.X1, Top.Y1 - Bottom.Y1)
-            P2 = New Point(Top.X2 - Bottom.X1, Top.Y2 - Bottom.Y1)
+            P1 = New Point(Selection.X1 - BaseImage.X1, Selection.Y1 - BaseImage.Y1)
+            P2 = New Point(Selection.X2 - BaseImage.X1, Selection.Y2 - BaseImage.Y1)
 
-            Dim BMPBlur As New SydaRa.Graphics.CS.BitmapBlur(CType(Bottom.Img, Bitmap))
+            Dim BMPBlur As New SydaRa.Graphics.CS.BitmapBlur(CType(BaseImage.Img, Bitmap))
             BMPBlur.MakeBlur(P1, P2)
             ' The clone is taken before BMPBlur is disposed, so the base image holds its own
             ' Bitmap.
-            Bottom.Img = CType(BMPBlur.Bitmap.Clone, Bitmap)
+            BaseImage.Img = CType(BMPBlur.Bitmap.Clone, Bitmap)
             BMPBlur.Dispose()
 
-            Me.Pic.Remove(Top)
+            Me.Pic.Remove(Selection)
             Me.PBCanvas.Refresh()
         Finally
             Cursor.Current = System.Windows.Forms.Cursors.Default
@@ -1485,9 +1482,9 @@ Public Class Canvas2
             ' give -4 per unit, so Value 50 puts the canvas Top at -200.
             Diff = Me.Height - Me.PBCanvas.Height
             If Diff > 0 Then Exit Sub
-            Dim Value As Integer
-            Value = SydaRa.Conversion.ToInteger(Diff / VScrollBar1.Maximum)
-            Me.PBCanvas.Top = Value * Me.VScrollBar1.Value
+            Dim PixelsPerUnit As Integer
+            PixelsPerUnit = SydaRa.Conversion.ToInteger(Diff / VScrollBar1.Maximum)
+            Me.PBCanvas.Top = PixelsPerUnit * Me.VScrollBar1.Value
         Catch ex As Exception
             Trace.WriteLine("Could not scroll: " & ex.ToString)
         End Try
@@ -1519,9 +1516,9 @@ Public Class Canvas2
             ' Same rule as the vertical bar, applied to width and Left.
             Diff = Me.Width - Me.PBCanvas.Width
             If Diff > 0 Then Exit Sub
-            Dim Value As Integer
-            Value = SydaRa.Conversion.ToInteger(Diff / HScrollBar1.Maximum)
-            Me.PBCanvas.Left = Value * Me.HScrollBar1.Value
+            Dim PixelsPerUnit As Integer
+            PixelsPerUnit = SydaRa.Conversion.ToInteger(Diff / HScrollBar1.Maximum)
+            Me.PBCanvas.Left = PixelsPerUnit * Me.HScrollBar1.Value
         Catch ex As Exception
             Trace.WriteLine("Could not scroll: " & ex.ToString)
         End Try
@@ -1608,18 +1605,14 @@ Public Class Canvas2
 
             ' The mouse position relative to the picture's bounds is used as the pixel position in
             ' the base image.
-            Dim P As New Point(e.X - ImgBounds.X, e.Y - ImgBounds.Y)
-            Dim Img As System.Drawing.Image
-            Img = CType(Me.Pic.Drawables(0), Drawable.DrawableImg).Img
-            Dim ImgAsBitmap As Bitmap = CType(Img, Bitmap)
+            Dim PointOnScreenshot As New Point(e.X - ImgBounds.X, e.Y - ImgBounds.Y)
+            Dim ImgAsBitmap As Bitmap = CType(CType(Me.Pic.Drawables(0), Drawable.DrawableImg).Img, Bitmap)
 
-            Dim PointOnScreenshot As Point
-            PointOnScreenshot = P
             Dim Colour As Color
             Try
                 ' Positions outside the bitmap make GetPixel throw, and the empty Catch leaves the
                 ' last colour on display.
-                Colour = CType(ImgAsBitmap, Bitmap).GetPixel(PointOnScreenshot.X, PointOnScreenshot.Y)
+                Colour = ImgAsBitmap.GetPixel(PointOnScreenshot.X, PointOnScreenshot.Y)
                 If Me.FrmColorPicker IsNot Nothing Then Me.FrmColorPicker.SetColor(Colour)
 
                 ' Substring(2) drops the alpha byte from the eight-digit hex: opaque red FFFF0000

@@ -65,14 +65,14 @@ Module Main
 
                     AddHandler Balloon.BalloonClick, AddressOf OnCheckForUpdatesBalloonClick
                     BalloonMsg = "Updates may be available - click here to check"
-                    Balloon.ShowBalloon(SystemTrayBalloon.EBalloonIcon.Info, BalloonMsg, "Screenshot Editor Pro", 15000)
+                    Balloon.ShowBalloon(SystemTrayBalloon.EBalloonIcon.Info, BalloonMsg, ApplicationTitle, 15000)
 
                 ElseIf SydaRa.Conversion.ToBoolean(Settings.GetSetting(ScreenGrabSettings.Keys.HideWelcome, "")) = False Then
                     Dim Balloon As New SystemTrayBalloon
 
                     AddHandler Balloon.BalloonClick, AddressOf OnWelcomeBalloonClick
                     BalloonMsg = "Screenshot Editor Pro is running and may be accessed via the System Tray or the PrintScreen (PrtScn) key on your keyboard. Enjoy!" & ControlChars.NewLine & ControlChars.NewLine & "Click here to hide this welcome message"
-                    Balloon.ShowBalloon(SystemTrayBalloon.EBalloonIcon.Info, BalloonMsg, "Screenshot Editor Pro", 15000)
+                    Balloon.ShowBalloon(SystemTrayBalloon.EBalloonIcon.Info, BalloonMsg, ApplicationTitle, 15000)
                 End If
 
             Catch ex As Exception
@@ -290,8 +290,6 @@ Module Main
     Private Sub SetupTraceListener()
         Dim DirInfo As DirectoryInfo
         Dim StrPath As String
-        Dim extError As Exception
-        Dim period As Integer
 
         Try
             ' The data folder sits under the parent of the executable's folder.
@@ -308,8 +306,7 @@ Module Main
 
             Trace.WriteLine(vbCrLf & "--" & Now.ToString("d MMM yyyy") & ", GDK v" & Application.ProductVersion.ToString)
 
-        Catch extError
-            period = 1
+        Catch
         End Try
     End Sub
 
@@ -418,7 +415,7 @@ Module Main
         ' press always passes. Any key within two seconds of a Print Screen is ignored.
         If Now > DateAdd(DateInterval.Second, 2, LastKeyPress) Then
             Try
-                If Hookstruct.vkCode = 44 Then ' PrintScr Key
+                If Hookstruct.vkCode = Keys.PrintScreen Then
                     ' The debounce window starts even if the Shift check below rejects this press.
                     LastKeyPress = Now
 
@@ -461,7 +458,7 @@ Module Main
             ' The clipboard is read a second time before reporting failure.
             WinImg = CType(Clipboard.GetDataObject.GetData(DataFormats.Bitmap), Image)
             If WinImg Is Nothing Then
-                MsgBox("The image could not be taken. Please try again", , "Screenshot Editor Pro")
+                MsgBox("The image could not be taken. Please try again", , ApplicationTitle)
                 Exit Sub
             End If
         End If
@@ -469,9 +466,9 @@ Module Main
         Canvas = InitialiseCanvas(WinImg)
         Canvas.LoadCanvas(WinImg)
         ' A pending pen state applies only to the next capture and is then cleared.
-        If Not NextPenState = Nothing Then
+        If NextPenState <> SydaRa.Graphics.Drawable.DrawablePicture.PenStates.None Then
             Canvas.PenState = NextPenState
-            NextPenState = Nothing
+            NextPenState = SydaRa.Graphics.Drawable.DrawablePicture.PenStates.None
         End If
 
     End Sub

@@ -179,7 +179,7 @@ Public Class SystemTrayForm
     ''' Closing this form always shuts the application down through Dispose, so nothing should rely
     ''' on the form staying alive after a close request.
     ''' </summary>
-    Private Sub SystemTrayForm_Closed(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+    Private Sub SystemTrayForm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         SystemTrayIcon.Dispose()
         Me.Dispose()
     End Sub

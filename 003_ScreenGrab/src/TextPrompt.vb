@@ -42,8 +42,8 @@ Partial Public Class TextPrompt
         Dim FD As New FontDialog
         Try
             If FD.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
-            Dim Doc As System.Xml.XmlElement = Serialization.Serialize(New SerializableFont(FD.Font), "")
-            Main.Settings.SetSetting(ScreenGrabSettings.Keys.DocumentFont, Doc.OuterXml)
+            Dim FontElement As System.Xml.XmlElement = Serialization.Serialize(New SerializableFont(FD.Font), "")
+            Main.Settings.SetSetting(ScreenGrabSettings.Keys.DocumentFont, FontElement.OuterXml)
             SettingsHaveChanged = True
         Catch ex As Exception
             Trace.WriteLine(ex.ToString)

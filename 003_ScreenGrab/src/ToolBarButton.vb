@@ -7,10 +7,7 @@ Imports SydaRa.Graphics
 Partial Public Class ToolBarButton
 
     Private BGBrush, BGBrushOver As LinearGradientBrush
-    ''' <summary>
-    ''' BGBrush is still Nothing here; the constructor assigns the real brush.
-    ''' </summary>
-    Private CurrentBrush As Brush = BGBrush
+    Private CurrentBrush As Brush
     Private OffPen, OnPen As Pen
     Private CurrentPen As Pen
     Private OnImage, OffImage As Image

@@ -79,15 +79,15 @@ Public Class ToolboxForm
     End Sub
 
     ''' <summary>
-    ''' This handler is wired to the Label button, and that button selects the Pick pen state.
+    ''' The Label button selects the numbered-label pen state.
     ''' </summary>
-    Private Sub BtnColorPicker_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BtnLabel.Click
-        RaiseEvent ChangeTool(DrawablePicture.PenStates.Pick)
+    Private Sub BtnLabel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BtnLabel.Click
+        RaiseEvent ChangeTool(DrawablePicture.PenStates.Label)
     End Sub
 #End Region
 
 #Region " Background Paint Event "
-    Private Sub EnterKeyForm_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
+    Private Sub ToolboxForm_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
         Dim B As LinearGradientBrush = Nothing
         Try
             ' A zero-size client area makes this constructor throw. The Catch then leaves the

@@ -11,8 +11,8 @@ Namespace Graphics.Drawable
 Public Class DrawablePicture
 
     ''' <summary>
-    ''' The editor's tools. Crop, Drawing, Magnify and Pick are other names of Marquee, Pen, Zoom
-    ''' and Label; None (0) means no tool.
+    ''' The editor's tools. Crop, Drawing and Magnify are other names of Marquee, Pen and Zoom;
+    ''' None (0) means no tool.
     ''' </summary>
     Public Enum PenStates
         None = 0
@@ -25,7 +25,6 @@ Public Class DrawablePicture
         Crop = Marquee
         Drawing = Pen
         Magnify = Zoom
-        Pick = Label
     End Enum
 
     ''' <summary>
