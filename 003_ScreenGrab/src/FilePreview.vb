@@ -42,8 +42,8 @@ Partial Public Class FilePreview
     ' "whensaved" must exist and parse as a date in the current culture, or this throws.
     If Me.ShowDate Then
       Dim SaveDate As String = XDoc.SelectSingleNode("screenshot/metadata").Attributes("whensaved").Value
-      Dim S As Date = SaveDate
-      Me.LblHeading.Text = S.ToString("d MMM yyyy hh:mmtt")
+      Dim WhenSaved As Date = SaveDate
+      Me.LblHeading.Text = WhenSaved.ToString("d MMM yyyy hh:mmtt")
     Else
       ' Without a date the picture covers the label and fills the height with equal margins, e.g.
       ' 184 - 2*8 = 168.
@@ -52,11 +52,9 @@ Partial Public Class FilePreview
     End If
 
     ' A stored thumbnail is used as is; otherwise the full drawing is rendered.
-    Dim ImageFile As XmlElement = XDoc.SelectSingleNode("screenshot/thumbimage/string")
-    If Not ImageFile Is Nothing Then
-      Dim ImageString As String = ImageFile.InnerText
-      Dim Bmp As Image = SydaRa.Objects.Serialization.StringToBitmap(ImageString)
-      PBImage.Image = Bmp
+    Dim ThumbNode As XmlElement = XDoc.SelectSingleNode("screenshot/thumbimage/string")
+    If Not ThumbNode Is Nothing Then
+      PBImage.Image = SydaRa.Objects.Serialization.StringToBitmap(ThumbNode.InnerText)
     Else
       Dim XPic As XmlElement = XDoc.SelectSingleNode("screenshot/DrawablePicture")
       Pic = SydaRa.Objects.Serialization.Deserialize(XPic, GetType(DrawablePicture))

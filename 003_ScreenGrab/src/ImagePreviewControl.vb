@@ -45,7 +45,6 @@ Partial Public Class ImagePreviewControl
             ' Line feeds become spaces so that attributes split across lines are still found.
             ImgHTML = ImgHTML.Replace(vbLf, " ")
             URL = Parse.GetHTMLAttribute("src", ImgHTML)
-            FileName = URL
             FileName = System.IO.Path.GetFileName(URL)
 
             CssStyle = Parse.GetHTMLAttribute("style", ImgHTML)
@@ -105,19 +104,19 @@ Partial Public Class ImagePreviewControl
             End If
         End If
         If CssClass <> "" Then
-            Dim ssform As ParseWebPageImagesForm.CssStyle
+            Dim StyleSheet As ParseWebPageImagesForm.CssStyle
             Dim CssStyleIndex As Integer
             Dim FoundEntry As Boolean = False
             ' Stylesheets are scanned from last to first, so a class found in a later sheet wins
             ' over the same class in an earlier one. Within one sheet, the first rule for any of
             ' the tag's class names that sets the attribute wins; names match in any case.
             For CssStyleIndex = StyleSheets.Count - 1 To 0 Step -1
-                ssform = StyleSheets.Item(CssStyleIndex)
+                StyleSheet = StyleSheets.Item(CssStyleIndex)
                 Dim CSSRegEx As New Text.RegularExpressions.Regex("(?<elementtype>[\w]*)\.(" & String.Join("|", Array.ConvertAll(Regex.Split(CssClass.Trim, "\s+"), AddressOf Regex.Escape)) & ")[\s]*{(?<style>[^}]+)}", RegexOptions.IgnoreCase)
                 Dim mt As Text.RegularExpressions.Match
                 Dim ElementType As String
                 Dim StyleDetails As String
-                For Each mt In CSSRegEx.Matches(SydaRa.Conversion.ToText(ssform.Css))
+                For Each mt In CSSRegEx.Matches(SydaRa.Conversion.ToText(StyleSheet.Css))
                     ElementType = mt.Result("${elementtype}")
                     ' Only bare ".class" rules and rules for the img or image element are used.
                     ' Rules for other elements with the same class are skipped.
@@ -126,8 +125,8 @@ Partial Public Class ImagePreviewControl
                         ReturnValue = Parse.GetCSSAttribute(StyleName, StyleDetails)
                         If ReturnValue <> "" Then
                             FromShort = "css class '" & CssClass & "'"
-                            If ssform.Type = ParseWebPageImagesForm.CssStyle.CssStyles.cssstylesheet Then
-                                FromLong = "obtained from css class '" & CssClass & "', found in " & SydaRa.Conversion.ToText(ssform.Href)
+                            If StyleSheet.Type = ParseWebPageImagesForm.CssStyle.CssStyles.cssstylesheet Then
+                                FromLong = "obtained from css class '" & CssClass & "', found in " & SydaRa.Conversion.ToText(StyleSheet.Href)
                             Else
                                 FromLong = "obtained from css class '" & CssClass & "', found in an embedded <style> tag"
                             End If
@@ -198,8 +197,8 @@ Partial Public Class ImagePreviewControl
                     ' aspect ratio and fits the box. Example: a 432x192 image in the 108x96 box
                     ' gives ratios 4 and 2, so scale 4 makes a 108x48 preview.
                     If (Image.Width > PBPreview.Width) Or (Image.Height > PBPreview.Height) Then
-                        Dim widthScale As Double = Image.Height / PBPreview.Height
-                        Dim heightScale As Double = Image.Width / PBPreview.Width
+                        Dim heightScale As Double = Image.Height / PBPreview.Height
+                        Dim widthScale As Double = Image.Width / PBPreview.Width
                         Dim scale As Double = Math.Max(widthScale, heightScale)
                         PBPreview.Image = Image.GetThumbnailImage((Image.Width / scale), (Image.Height / scale), Nothing, Nothing)
                     Else
@@ -256,8 +255,8 @@ Partial Public Class ImagePreviewControl
             ' This guard avoids dividing by zero while the total is unknown. Example: 30000 of
             ' 120000 bytes on a 452 px panel fills 113 px and shows 25%.
             If TotalDownloadBytes > 0 AndAlso CurrentDownloadBytes > 0 Then
-                Dim num As Double = CurrentDownloadBytes / TotalDownloadBytes * PnlProgress.Width
-                Dim fillRectangle As New Rectangle(0, 0, CInt(num), PnlProgress.Height)
+                Dim filledWidth As Double = CurrentDownloadBytes / TotalDownloadBytes * PnlProgress.Width
+                Dim fillRectangle As New Rectangle(0, 0, CInt(filledWidth), PnlProgress.Height)
                 Dim progressBrush As LinearGradientBrush = New LinearGradientBrush(fillRectangle, Color.LightCyan, Color.LightSlateGray, LinearGradientMode.Horizontal)
                 e.Graphics.FillRectangle(progressBrush, fillRectangle)
                 progressBrush.Dispose()
@@ -267,7 +266,7 @@ Partial Public Class ImagePreviewControl
                 StatusText = FileName
             Else
                 If TotalDownloadBytes > CurrentDownloadBytes Then
-                    StatusText = "Downloading " & FileName & " (" & SydaRa.Conversion.ToDouble(CurrentDownloadBytes / TotalDownloadBytes * 100).ToString("0") & "%)"
+                    StatusText = "Downloading " & FileName & " (" & (CurrentDownloadBytes / TotalDownloadBytes * 100).ToString("0") & "%)"
                     Trace.WriteLine(StatusText)
                 Else
                     StatusText = FileName & " (Download Complete)"
@@ -275,7 +274,6 @@ Partial Public Class ImagePreviewControl
             End If
             e.Graphics.DrawString(StatusText, Font, StatusBrush, 5, 3)
         Catch ex As Exception
-            Dim L As String = ex.ToString
         End Try
     End Sub
 

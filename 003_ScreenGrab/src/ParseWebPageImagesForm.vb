@@ -1,6 +1,4 @@
 Imports ScreenGrabLicense
-Imports SydaRa.IO.General
-Imports SydaRa.IO.Image
 Imports SydaRa.IO.WebDownload
 Imports SydaRa.Text
 Imports SydaRa.Text.Parse
@@ -11,7 +9,6 @@ Imports System.Threading
 Imports System.Text.RegularExpressions
 Imports Crownwood.Magic.Controls
 Imports Crownwood.Magic.Collections
-Imports Office.MsoTriState
 
 Public Class ParseWebPageImagesForm
     Private Const IMAGE_PREVIEW_MARGIN As Integer = 5
@@ -297,8 +294,7 @@ Public Class ParseWebPageImagesForm
     End Sub
 
     Private Sub DrpURL_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DrpURL.KeyDown
-        ' Key code 13 is the same key as Keys.Enter.
-        If e.KeyCode = 13 Or e.KeyCode = Keys.Enter Then BtnGetImages_Click(Nothing, Nothing)
+        If e.KeyCode = Keys.Enter Then BtnGetImages_Click(Nothing, Nothing)
     End Sub
 
     Private Sub DownloadProgressCallback(ByVal bytesSoFar As Integer, ByVal totalBytes As Integer)
@@ -324,7 +320,7 @@ Public Class ParseWebPageImagesForm
     End Sub
 
     Private Sub BtnGenerateThumbnails_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnThumbnail.Click
-        Dim Err As New StringBuilder(vbCrLf, 100)
+        Dim LoadErrors As New StringBuilder(vbCrLf, 100)
         Try
             Cursor.Current = Cursors.WaitCursor
             For Each ImgPreview As ImagePreviewControl In PnlImages.Controls
@@ -353,11 +349,11 @@ Public Class ParseWebPageImagesForm
                 Catch ex As Exception
                     ' A failure on one image is collected, and the remaining images are still
                     ' processed.
-                    Err.Append(ImgPreview.FileName & " could not be loaded: " & ex.Message)
+                    LoadErrors.Append(ImgPreview.FileName & " could not be loaded: " & ex.Message)
                     Trace.WriteLine(ex.ToString)
                 End Try
             Next
-            If Err.Length > 0 Then MsgBox(Err.ToString())
+            If LoadErrors.Length > 0 Then MsgBox(LoadErrors.ToString())
 
             ' Delete temp dir
             Try
@@ -412,15 +408,15 @@ Public Class ParseWebPageImagesForm
             Dim imgWidth As Integer = (PnlImages.Width - 17 - 10)
 
             PnlImages.AutoScroll = False
-            Dim PI As ImagePreviewControl
-            For Each PI In AllImages
+            Dim Preview As ImagePreviewControl
+            For Each Preview In AllImages
                 ' When checked, only selected previews are shown.
-                If Not ChkInvalidImagesOnly.Checked OrElse PI.IsSelected Then
-                    PI.Left = IMAGE_PREVIEW_MARGIN
-                    PI.Top = ImageTop
-                    ImageTop += PI.Height + 5
-                    PI.Width = imgWidth
-                    PnlImages.Controls.Add(PI)
+                If Not ChkInvalidImagesOnly.Checked OrElse Preview.IsSelected Then
+                    Preview.Left = IMAGE_PREVIEW_MARGIN
+                    Preview.Top = ImageTop
+                    ImageTop += Preview.Height + IMAGE_PREVIEW_MARGIN
+                    Preview.Width = imgWidth
+                    PnlImages.Controls.Add(Preview)
                 End If
                 Application.DoEvents()
             Next

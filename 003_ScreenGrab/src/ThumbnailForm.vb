@@ -56,22 +56,22 @@ Public Class ThumbnailForm
             BindPresentations()
 
             'Load border color
-            Dim sol As String = Main.Settings.GetSetting(ScreenGrabSettings.Keys.Thumb_BorderColor, "")
+            Dim storedBorderColor As String = Main.Settings.GetSetting(ScreenGrabSettings.Keys.Thumb_BorderColor, "")
             Try
-                If sol = "" Then
+                If storedBorderColor = "" Then
                     PnlBorderColor.BackColor = Color.Black
                 Else
                     ' The colour is stored as its ARGB integer, so black is read back from
                     ' -16777216. Anything that cannot be parsed falls back to black.
-                    PnlBorderColor.BackColor = Color.FromArgb(CInt(sol))
+                    PnlBorderColor.BackColor = Color.FromArgb(CInt(storedBorderColor))
                 End If
             Catch
                 PnlBorderColor.BackColor = Color.Black
             End Try
 
             'Load whether borders are to be shown or not
-            Dim bol As String = Main.Settings.GetSetting(ScreenGrabSettings.Keys.Thumb_ShowBorder, "")
-            ChkCreateBorder.Checked = SydaRa.Conversion.ToBoolean(bol)
+            Dim storedShowBorder As String = Main.Settings.GetSetting(ScreenGrabSettings.Keys.Thumb_ShowBorder, "")
+            ChkCreateBorder.Checked = SydaRa.Conversion.ToBoolean(storedShowBorder)
             ' The handler is called directly because assigning a value equal to the current
             ' Checked state raises no CheckedChanged. Without this call the panel's enabled state
             ' could stay out of step.
@@ -145,17 +145,15 @@ Public Class ThumbnailForm
         Try
 
             Me.SystemWorking("") = True
-            Dim counter As Integer = 0
             For Each fName As String In ofd.FileNames
-                counter += 1
                 Me.SystemWorking("Loading " & System.IO.Path.GetFileName(fName)) = True
 
 
                 'Load this file for processing
                 Try
-                    Dim fLoaded As String = LoadFileForProcessing(fName)
-                    If Not fLoaded = "" Then
-                        ErrorString.Append(fLoaded)
+                    Dim loadError As String = LoadFileForProcessing(fName)
+                    If Not loadError = "" Then
+                        ErrorString.Append(loadError)
                     End If
                 Catch ex As Exception
                     'Can't load the file
@@ -287,12 +285,12 @@ Public Class ThumbnailForm
 
     Private Sub BtnBrowseDestination_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnBrowseDestination.Click
         Dim fbd As FolderBrowserDialog
-        Dim fName As String = ""
+        Dim startFolder As String = ""
         'First set root directory
         Try
             Dim dDir As New System.IO.DirectoryInfo(TxtDestinationFolder.Text)
             If dDir.Exists Then
-                fName = dDir.FullName
+                startFolder = dDir.FullName
             End If
         Catch
         End Try
@@ -300,7 +298,7 @@ Public Class ThumbnailForm
         'Let the user pick the folder
         Try
             fbd = New FolderBrowserDialog
-            If Not fName = "" Then fbd.SelectedPath = fName
+            If Not startFolder = "" Then fbd.SelectedPath = startFolder
             If fbd.ShowDialog() <> DialogResult.OK Then Exit Sub
 
             'Set destination folder
@@ -337,18 +335,18 @@ Public Class ThumbnailForm
         Dim specificWidth As Integer = 0
         Dim specificHeight As Integer = 0
 
-        'Find out whether any default widths have been overridden
-        Dim DefaultSizeOverriden As Boolean = False
+        'Find out whether any image keeps the default size
+        Dim AnyImageUsesDefaultSize As Boolean = False
         ' The flag is True when at least one image does not override its size, meaning that image
         ' uses the default dimensions.
         For Each lvi As ListViewItem In LstPendingImages.Items
             If Not CType(lvi.Tag, PendingImage).OverrideSize Then
-                DefaultSizeOverriden = True
+                AnyImageUsesDefaultSize = True
                 Exit For
             End If
         Next
 
-        If DefaultSizeOverriden Then
+        If AnyImageUsesDefaultSize Then
             If ChkForceWidth.Checked Then specificWidth = SydaRa.Conversion.ToInteger(TxtWidth.Text)
             If ChkForceHeight.Checked Then specificHeight = SydaRa.Conversion.ToInteger(TxtHeight.Text)
             ' Only one of width or height has to be positive. For images that use the default
@@ -640,11 +638,11 @@ Public Class ThumbnailForm
             Try
                 Me.SystemWorking("Loading files") = True
                 Dim fInfo As System.IO.FileInfo
-                Dim rString As String
+                Dim loadError As String
                 For Each fInfo In dInfo.GetFiles
-                    rString = LoadFileForProcessing(fInfo.FullName)
-                    If Not rString = "" Then
-                        ErrorString.Append(rString)
+                    loadError = LoadFileForProcessing(fInfo.FullName)
+                    If Not loadError = "" Then
+                        ErrorString.Append(loadError)
                     End If
                 Next
             Finally
@@ -685,7 +683,7 @@ Public Class ThumbnailForm
     Private Sub OnLoadScreenshot(ByVal DataSource As Xml.XmlDocument, ByVal PathToDataSource As String)
         ' Static keeps the last chosen name for as long as this form instance lives. It is offered
         ' as the starting name in the naming dialog.
-        Static LastFilesOpened As String = ""
+        Static LastScreenshotName As String = ""
         Try
             Me.SystemWorking("Loading screenshot") = True
             'Convert 'DataSource' into a bitmap first
@@ -713,7 +711,7 @@ Public Class ThumbnailForm
             Try
                 'Ask user for file name that is different from any that are currently in the queue
                 dialog = New SpecifyScreenshotTypeForm("")
-                dialog(False) = LastFilesOpened
+                dialog(False) = LastScreenshotName
                 dialog.Img = img
                 If dialog.ShowDialog() <> DialogResult.OK Then Exit Sub
                 ' An empty name cancels the load. Finally still disposes the dialog.
@@ -722,7 +720,7 @@ Public Class ThumbnailForm
                 p.OriginalFileName = dialog(False)
 
                 Try
-                    LastFilesOpened = dialog(False)
+                    LastScreenshotName = dialog(False)
                 Catch Ex As Exception
                     Trace.WriteLine(Ex.ToString)
                 End Try
@@ -843,27 +841,27 @@ Public Class ThumbnailForm
     End Sub
 
     Private Sub BtnFont_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnFont.Click
-        Dim ofonts As FontDialog
+        Dim oFontDialog As FontDialog
         Dim oFont As Font
         Try
-            ofonts = New FontDialog
-            ofonts.AllowVectorFonts = False
-            ofonts.AllowVerticalFonts = False
-            ofonts.FontMustExist = True
-            ofonts.ShowColor = False
-            ofonts.ShowEffects = False
-            ofonts.Font = LblFont.Font
+            oFontDialog = New FontDialog
+            oFontDialog.AllowVectorFonts = False
+            oFontDialog.AllowVerticalFonts = False
+            oFontDialog.FontMustExist = True
+            oFontDialog.ShowColor = False
+            oFontDialog.ShowEffects = False
+            oFontDialog.Font = LblFont.Font
 
-            ofonts.ShowDialog()
+            oFontDialog.ShowDialog()
 
             ' If the dialog is cancelled, Font keeps the font it was given, so the current font
             ' stays.
-            oFont = ofonts.Font
+            oFont = oFontDialog.Font
         Catch ex As Exception
             MsgBox("Your font could not be loaded: " & ex.Message)
             oFont = FontDefault
         Finally
-            If Not ofonts Is Nothing Then ofonts.Dispose()
+            If Not oFontDialog Is Nothing Then oFontDialog.Dispose()
         End Try
 
         LblFont.Text = oFont.Name
