@@ -93,7 +93,7 @@ Public Class LoadScreenshotForm
             Dim ListFile As FileInfo
             Dim Doc As XmlDocument
             Dim BBS As FilePreview
-            Dim CurrentArtist As Integer
+            Dim FileNumber As Integer
             For Each ListFile In List
                 'Stop processing if we're quitting this window
                 If Me.IsDisposed Then Exit For
@@ -101,8 +101,8 @@ Public Class LoadScreenshotForm
                 ' A file that fails to load is traced and skipped without advancing the layout
                 ' position, so no gap is left for it.
                 Try
-                    CurrentArtist += 1
-                    Me.LblMessage.Text = "Loading file " & CurrentArtist & " of " & List.Count
+                    FileNumber += 1
+                    Me.LblMessage.Text = "Loading file " & FileNumber & " of " & List.Count
                     Me.LblMessage.Refresh()
 
                     Doc = New XmlDocument
@@ -170,11 +170,7 @@ Public Class LoadScreenshotForm
     End Sub
 
     Private Sub DeleteSelectedItem()
-        Dim SelectedIndex As Integer
-
         If Not Me.SelectedItem Is Nothing Then
-            SelectedIndex = Me.PnlFiles.Controls.IndexOf(Me.SelectedItem)
-
             'First get confirmation from the user, we're gonna delete this thing
             If MsgBox("Deleting this image will remove it from your repository as well as any presentations you may have included it in. Continue?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 Try
@@ -214,11 +210,11 @@ Public Class LoadScreenshotForm
                     Next
 
                     'Delete the screenshot
-                    Dim Test As New FileInfo(Me.SelectedItem.FileName)
+                    Dim ScreenshotFile As New FileInfo(Me.SelectedItem.FileName)
                     ' The file is deleted after every presentation has been saved, so if the
                     ' delete throws, the presentations have already dropped their references
                     ' to it.
-                    Test.Delete()
+                    ScreenshotFile.Delete()
 
                     'Remove the file from the display list
                     Me.PnlFiles.Controls.Remove(Me.SelectedItem)

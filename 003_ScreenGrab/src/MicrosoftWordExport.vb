@@ -39,19 +39,19 @@ Public Class MicrosoftWordExport
         'Check Classes Root for Word.Application key
         Dim k As RegistryKey
         Dim CR As RegistryKey = Registry.ClassesRoot
-        Dim bln As Boolean = False
+        Dim IsInstalled As Boolean = False
         Try
             k = CR.OpenSubKey("Word.Application")
-            bln = k IsNot Nothing
+            IsInstalled = k IsNot Nothing
         Catch ex As Exception
             Trace.WriteLine("Could not check registry key: " & ex.ToString)
-            bln = False
+            IsInstalled = False
         Finally
             If k IsNot Nothing Then
                 k.Close()
             End If
         End Try
-        Return bln
+        Return IsInstalled
     End Function
 
     Public Sub Generate(ByVal Pres As Presentation)
@@ -154,7 +154,7 @@ Public Class MicrosoftWordExport
     Private Sub SetFont(ByVal R As Word.Range, ByVal F As System.Drawing.Font)
         R.Font.Name = F.Name
         ' F.Size is in the font's own unit, so BodyFont's 10 pixels becomes 10 points here.
-        R.Font.Size = CSng(F.Size)
+        R.Font.Size = F.Size
     End Sub
 
     Protected Sub AddParagraph(ByVal Text As String, Optional ByVal Bold As Integer = 0, Optional ByVal Alignment As Word.WdParagraphAlignment = Word.WdParagraphAlignment.wdAlignParagraphLeft, Optional ByVal F As System.Drawing.Font = Nothing)
@@ -164,7 +164,7 @@ Public Class MicrosoftWordExport
         r.ParagraphFormat.Alignment = Alignment
         r.ListFormat.RemoveNumbers()
         ' 0 means not bold; the title passes 1.
-        r.Font.Bold = CInt(Bold.ToString())
+        r.Font.Bold = Bold
         r.Text = Text
         r.InsertParagraphAfter()
         ' The font is set last so it covers the text just written.

@@ -5,8 +5,6 @@ Imports System.IO
 Imports System.Xml
 Imports System.Xml.Serialization
 Imports SydaRa.Objects
-Imports SydaRa.Strings
-Imports SydaRa.Parameters
 Imports SydaRa.Forms
 
 
@@ -42,15 +40,15 @@ Public Class Presentation
         ' Items are saved in DisplayOrder order.
         PresentationItems.Sort(New PresentationItemComparer())
 
-        Dim MainNode As XmlElement
+        Dim PresentationNode As XmlElement
         Dim xd As New XmlDocument
         ' GetPresentations reads from "screengrabberpresentation/Presentation", so this name must
         ' match it.
-        Dim Main As XmlElement = xd.CreateElement("screengrabberpresentation")
-        xd.AppendChild(Main)
+        Dim RootNode As XmlElement = xd.CreateElement("screengrabberpresentation")
+        xd.AppendChild(RootNode)
 
-        MainNode = Serialization.Serialize(Me, "")
-        Main.AppendChild(xd.ImportNode(MainNode, True))
+        PresentationNode = Serialization.Serialize(Me, "")
+        RootNode.AppendChild(xd.ImportNode(PresentationNode, True))
         ' The file the earlier title was saved in; a new file name below leaves it behind.
         Dim OldFileName As String = FileName
         If (IsNew) Then
@@ -80,11 +78,11 @@ Public Class Presentation
 
         ' The new item goes after the highest existing order, so orders 1 and 3 give 4, and an
         ' empty list gives 1.
-        Dim I As Integer = 0
+        Dim HighestOrder As Integer = 0
         For Each P As PresentationItem In PresentationItems
-            If P.DisplayOrder > I Then I = P.DisplayOrder
+            If P.DisplayOrder > HighestOrder Then HighestOrder = P.DisplayOrder
         Next
-        PI.DisplayOrder = I + 1
+        PI.DisplayOrder = HighestOrder + 1
 
         PresentationItems.Add(PI)
         Return PI

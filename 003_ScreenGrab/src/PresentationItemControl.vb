@@ -1,6 +1,3 @@
-Imports SydaRa.Graphics.Drawing
-
-
 Public Class PresentationItemControl
 
     Public Event FinishedDragging(ByVal Ctl As PresentationItemControl)
@@ -9,7 +6,7 @@ Public Class PresentationItemControl
     Public PI As Presentation.PresentationItem
     Public MouseDownOffset As Integer
     Dim Dragging As Boolean = False
-    Dim MouseX, MouseY As Integer
+    Dim GrabOffsetX, GrabOffsetY As Integer
     Public TopBeforeDragStarted As Integer = 0
 
     Public Sub New()
@@ -118,19 +115,18 @@ Public Class PresentationItemControl
 
             ' The grab offset is negated, so adding it to the cursor position keeps the grabbed
             ' point under the pointer.
-            MouseX = -e.X
-            MouseY = -e.Y
+            GrabOffsetX = -e.X
+            GrabOffsetY = -e.Y
             Me.Invalidate()
         End If
     End Sub
 
     Private Sub PBDrag_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PBDrag.MouseMove, FilePreview1.MouseMove
         If Dragging = True Then
-            Dim point2 As New Point()
-            point2 = Me.Parent.PointToClient(Control.MousePosition)
-            point2.Offset(MouseX, MouseY)
+            Dim DragLocation As Point = Me.Parent.PointToClient(Control.MousePosition)
+            DragLocation.Offset(GrabOffsetX, GrabOffsetY)
             ' Only Top follows the mouse, so the row moves vertically.
-            Me.Top = point2.Y
+            Me.Top = DragLocation.Y
             If Me.Parent.GetType.IsSubclassOf(GetType(ScrollableControl)) Then
                 DirectCast(Me.Parent, ScrollableControl).ScrollControlIntoView(Me)
             End If

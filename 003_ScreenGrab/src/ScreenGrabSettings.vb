@@ -2,7 +2,6 @@ Option Strict On
 Option Explicit On 
 
 Imports SydaRa.Forms
-Imports SydaRa.Strings
 Imports Microsoft.Win32
 
 Public Class ScreenGrabSettings

@@ -40,7 +40,7 @@ Public Class SettingsForm
                 If ColorString = "" Then
                     PnlColor.BackColor = Color.Black
                 Else
-                    ' The colour is stored as the integer from ToArgb (see 492). A value CInt
+                    ' The colour is stored as the integer from ToArgb (see BtnOkay_Click). A value CInt
                     ' cannot convert throws and falls back to black.
                     PnlColor.BackColor = Color.FromArgb(CInt(ColorString))
                 End If
@@ -102,7 +102,7 @@ Public Class SettingsForm
                     Dim doc As New System.Xml.XmlDocument
                     doc.LoadXml(FontString)
                     ' Reads the first child node, which must match the element written by
-                    ' Serialize at 507.
+                    ' Serialize in BtnOkay_Click.
                     f = CType( _
                         Serialization.Deserialize(doc.ChildNodes(0), GetType(SerializableFont)), Serializable.SerializableFont)
                     Font = f.GetFont
@@ -138,8 +138,8 @@ Public Class SettingsForm
             Settings.SetSetting(ScreenGrabSettings.Keys.RequireShiftKey, RadShiftAndPrintScreen.Checked)
             Settings.SetSetting(ScreenGrabSettings.Keys.ShowBorder, ChkBorder.Checked)
             Settings.SetSetting(ScreenGrabSettings.Keys.BorderColor, PnlColor.BackColor.ToArgb)
-            ' This runs even when TxtWatermark is disabled; its text is then the value loaded at
-            ' 402.
+            ' This runs even when TxtWatermark is disabled; its text is then the value loaded in
+            ' SettingsForm_Load.
             Watermark.SaveWatermark(TxtWatermark.Text)
 
             If RadCommentTool.Checked Then

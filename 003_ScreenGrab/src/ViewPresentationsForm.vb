@@ -40,7 +40,6 @@ Public Class ViewPresentationsForm
             Return _CurrentPresentation
         End Get
         Set(ByVal Value As Presentation)
-            Dim Changed As Boolean = (Value IsNot Me.CurrentPresentation)
             _CurrentPresentation = Value
             ' Every assignment, even of the same presentation, rebuilds all item controls and
             ' clears HasChanged, so unsaved edits are dropped; call SaveCurrentPresentation first
@@ -227,7 +226,7 @@ Public Class ViewPresentationsForm
 
                 ' The first control sits at Top 2, one CONTROL_ITEM_SPACE from the panel top, the
                 ' same origin the drag snapping uses.
-                LastPos = 2
+                LastPos = CONTROL_ITEM_SPACE
                 For Each PIC In Items
                     LastPos = AddPresentationItemControl(PIC, LastPos)
                     System.Windows.Forms.Application.DoEvents()
@@ -355,7 +354,7 @@ Public Class ViewPresentationsForm
         LoadSelectedPresentation()
     End Sub
     Private Sub LstPresentations_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles LstPresentations.KeyDown
-        If e.KeyCode = Windows.Forms.Keys.Return Or e.KeyCode = Windows.Forms.Keys.Enter Then
+        If e.KeyCode = Keys.Enter Then
             LoadSelectedPresentation()
         ElseIf e.KeyCode = Keys.Delete Then
             ' Reuses the menu handler, which checks the selection count itself, since the menu's
@@ -392,17 +391,17 @@ Public Class ViewPresentationsForm
     End Sub
     Private Function SaveCurrentPresentation(ByVal Prompt As Boolean, ByVal RebindPresentationList As Boolean) _
         As Boolean
-        Dim XDoc As System.Xml.XmlElement
+        Dim FontXml As System.Xml.XmlElement
 
         ' Fonts are written to settings before the early returns below, so they persist even with
         ' no presentation, no changes, or a declined prompt.
         Try
-            XDoc = SydaRa.Objects.Serialization.Serialize( _
+            FontXml = SydaRa.Objects.Serialization.Serialize( _
                 New SydaRa.Graphics.Serializable.SerializableFont(Me.LblBodyFont.Font), "")
-            Main.Settings.SetSetting(ScreenGrabSettings.Keys.PresentationFontBody, XDoc.OuterXml)
-            XDoc = SydaRa.Objects.Serialization.Serialize( _
+            Main.Settings.SetSetting(ScreenGrabSettings.Keys.PresentationFontBody, FontXml.OuterXml)
+            FontXml = SydaRa.Objects.Serialization.Serialize( _
                 New SydaRa.Graphics.Serializable.SerializableFont(Me.LblHeading1Font.Font), "")
-            Main.Settings.SetSetting(ScreenGrabSettings.Keys.PresentationFontHeading1, XDoc.OuterXml)
+            Main.Settings.SetSetting(ScreenGrabSettings.Keys.PresentationFontHeading1, FontXml.OuterXml)
         Catch ex As Exception
             MsgBox("Your fonts could not be saved: " & ex.Message)
         End Try
@@ -523,11 +522,10 @@ Public Class ViewPresentationsForm
             ' The message is drawn only while the panel has no item controls, so it disappears
             ' once any item is added.
             If (Me.PnlItems.Controls.Count = 0) And (Me.ItemsMessage <> "") Then
-                Dim Str As String = Me.ItemsMessage
                 Dim B As New Drawing.SolidBrush(Drawing.Color.Black)
                 Dim SF As New Drawing.StringFormat
                 SF.Alignment = Drawing.StringAlignment.Center
-                e.Graphics.DrawString(Str, Me.Font, B, New Drawing.RectangleF(0, 150, Me.PnlItems.Width, 400), SF)
+                e.Graphics.DrawString(Me.ItemsMessage, Me.Font, B, New Drawing.RectangleF(0, 150, Me.PnlItems.Width, 400), SF)
                 B.Dispose()
             End If
         Catch ex As Exception
